@@ -1,7 +1,7 @@
 Partial Public Class fmAPSendHQ
     Inherits System.Windows.Forms.Form
 
-    Private Sub cmdExec_Click(sender As Object, e As System.EventArgs)
+    Private Sub cmdExec_Click(sender As Object, e As System.EventArgs) Handles cmdExec.Click
 
         On Error GoTo errPrc
         Dim vMsg As String = ""

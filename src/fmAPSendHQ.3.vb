@@ -119,7 +119,7 @@ ErrorHandler:
     End Sub
 
     Private Sub cmdLoadMenu_Click(ByVal sender As System.Object, _
-                                  ByVal e As System.EventArgs)
+                                  ByVal e As System.EventArgs) Handles cmdLoadMenu.Click
         On Error GoTo ErrorHandler
 
         Dim lsMsg As String = "", lsFileNameNoExt As String = ""
@@ -171,7 +171,7 @@ ErrorHandler:
     '   download PO from HQ to the local database
     '--------------------------------------------------------------------------------------
     Private Sub cmdDownLoadPO_Click(ByVal sender As System.Object, _
-                                    ByVal e As System.EventArgs)
+                                    ByVal e As System.EventArgs) Handles cmdDownLoadPO.Click
         On Error GoTo ErrorHandler
 
         Dim lsDbConnStr As String

@@ -95,7 +95,7 @@ ErrorHandler:
     End Function
 
 
-    Private Sub cmdAddFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdAddFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddFile.Click
         On Error GoTo ErrorHandler
         Dim vAns As String, vMsg As String, vItem
 
@@ -120,7 +120,7 @@ ErrorHandler:
         Resume ExitHere
     End Sub
 
-    Private Sub cmdSelectFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSelectFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectFile.Click
         On Error GoTo ErrorHandler
         Dim vAns As String, vMsg As String, vDir
 
@@ -136,7 +136,7 @@ ErrorHandler:
                 lblDDLog.Text = vDir
                 ListDirDDfiles(vDir, fgDDLog)
             End If
-            SaveSetting("BK3", "BKSendBHQ", "txtDir", txtDir.Text)
+            SaveSetting("AP7", "APSendHQ", "txtDir", txtDir.Text)
         End If
 
 ExitHere:
@@ -285,7 +285,7 @@ ErrorHandler:
         Resume ExitHere
     End Sub
 
-    Private Sub cmdSetFTP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSetFTP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSetFTP.Click
         On Error GoTo ErrorHandler
         Dim vAns As String, vMsg As String
 
@@ -330,7 +330,7 @@ ErrorHandler:
         Resume ExitHere
     End Sub
 
-    Private Sub cmdFtpPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdFtpPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFtpPort.Click
         On Error GoTo ErrorHandler
         Dim vAns As String, vMsg As String, vKey As String
 

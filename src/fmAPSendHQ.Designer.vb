@@ -1,6 +1,19 @@
 Partial Class fmAPSendHQ
     Inherits System.Windows.Forms.Form
 
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
@@ -375,6 +388,7 @@ Partial Class fmAPSendHQ
         Me.cmdDownLoadPO.TabIndex = 30
         Me.cmdDownLoadPO.Text = "下載他店訂單"
         Me.cmdDownLoadPO.UseVisualStyleBackColor = False
+        Me.cmdDownLoadPO.Visible = False
         '
         'cmdMatOrder
         '
@@ -397,6 +411,7 @@ Partial Class fmAPSendHQ
         Me.cmdLoadMenu.TabIndex = 28
         Me.cmdLoadMenu.Text = "更新MENU"
         Me.cmdLoadMenu.UseVisualStyleBackColor = False
+        Me.cmdLoadMenu.Visible = False
         '
         'cmdExec
         '
@@ -1318,4 +1333,56 @@ Partial Class fmAPSendHQ
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents pnlBottom As System.Windows.Forms.Panel
+    Friend WithEvents cmdExit As System.Windows.Forms.Button
+    Friend WithEvents pnlTop As System.Windows.Forms.Panel
+    Friend WithEvents lblTitle As System.Windows.Forms.Label
+    Friend WithEvents pnlMain As System.Windows.Forms.Panel
+    Friend WithEvents pag1 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents pna01 As System.Windows.Forms.Panel
+    Friend WithEvents fgTmpItem As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents cmdAddFile As System.Windows.Forms.Button
+    Friend WithEvents cmdMatOrder As System.Windows.Forms.Button
+    Friend WithEvents cmdLoadMenu As System.Windows.Forms.Button
+    Friend WithEvents cmdExec As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdSelectFile As System.Windows.Forms.Button
+    Friend WithEvents lbl01 As System.Windows.Forms.Label
+    Friend WithEvents pag2 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents chkUpdateEXE As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdPingHostIP As System.Windows.Forms.Button
+    Friend WithEvents cmdTestHinet As System.Windows.Forms.Button
+    Friend WithEvents cmdPingTest As System.Windows.Forms.Button
+    Friend WithEvents cmdSendStore As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdFtpPort As System.Windows.Forms.Button
+    Friend WithEvents cmdSetFTP As System.Windows.Forms.Button
+    Friend WithEvents lbl02 As System.Windows.Forms.Label
+    Friend WithEvents lbl03 As System.Windows.Forms.Label
+    Friend WithEvents lbl04 As System.Windows.Forms.Label
+    Friend WithEvents lbl05 As System.Windows.Forms.Label
+    Friend WithEvents lbl06 As System.Windows.Forms.Label
+    Friend WithEvents lbl07 As System.Windows.Forms.Label
+    Friend WithEvents pag3 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents cmdLoadCustUpdate As System.Windows.Forms.Button
+    Friend WithEvents cmdUpdateItemPromo As System.Windows.Forms.Button
+    Friend WithEvents cmdLoadCustCheckStore As System.Windows.Forms.Button
+    Friend WithEvents cmdLoadCust As System.Windows.Forms.Button
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdSetUSBdir As System.Windows.Forms.Button
+    Friend WithEvents cmdViewCustFile As System.Windows.Forms.Button
+    Friend WithEvents txtCustFile As System.Windows.Forms.TextBox
+    Friend WithEvents pag4 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents cmdLoadStoreMenu As System.Windows.Forms.Button
+    Friend WithEvents cmdProcPCfile As System.Windows.Forms.Button
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents pag5 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents cmdDownLoad As System.Windows.Forms.Button
+    Friend WithEvents lbl2ndFTP As System.Windows.Forms.Label
+    Friend WithEvents pag7 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
 End Class

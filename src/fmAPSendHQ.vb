@@ -146,7 +146,7 @@ Partial Public Class fmAPSendHQ
 
         ' The default folder is replaced only by a saved "txtDir" value that is not blank after
         ' trimming.
-        txtDir.Text = "C:\BK35\DAT"
+        txtDir.Text = lsAPPATH
 
         Dim lss1 As Object = GetSetting("AP7", "APSendHQ", "txtDir", "")
         If Trim(lss1) <> "" Then txtDir.Text = lss1
@@ -300,7 +300,7 @@ ErrorHandler:
     End Sub
 #End Region
 
-    Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
         End
     End Sub
 
@@ -308,7 +308,7 @@ ErrorHandler:
 
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' When the timer runs, the clock replaces the user ID that initForm put in lblMode.
         Dim lsTime As String
         lsTime = Format(Now, "HH:mm:ss")
@@ -325,7 +325,7 @@ ErrorHandler:
         Resume Next
     End Sub
 
-    Private Sub lblProgID_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblProgID_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblProgID.Click
         Dim lssource, lsintegrity As String
         Dim loinfo As System.IO.FileInfo
         Dim lsdatetime As String

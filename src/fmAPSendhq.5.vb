@@ -6,7 +6,7 @@ Partial Public Class fmAPSendHQ
 
     Friend WithEvents fgTmp As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
 
-    Private Sub chkPingFirst_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkPingFirst_CheckedChanged(sender As Object, e As EventArgs) Handles chkPingFirst.CheckedChanged
         '-----------------------------------------------------
         On Error Resume Next
         If chkPingFirst.Checked = True Then
@@ -18,7 +18,7 @@ Partial Public Class fmAPSendHQ
         End If
     End Sub
 
-    Private Sub chkAutoSilentSend_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkAutoSilentSend_CheckedChanged(sender As Object, e As EventArgs) Handles chkAutoSilentSend.CheckedChanged
         '------------------------------------------------------------
         On Error Resume Next
         If chkAutoSilentSend.Checked = True Then
@@ -29,7 +29,7 @@ Partial Public Class fmAPSendHQ
 
     End Sub
 
-    Private Sub chkNoUpdateMenu_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkNoUpdateMenu_CheckedChanged(sender As Object, e As EventArgs) Handles chkNoUpdateMenu.CheckedChanged
         '--------------------------------------------------------------------
         On Error Resume Next
         If chkNoUpdateMenu.Checked = True Then
@@ -39,7 +39,7 @@ Partial Public Class fmAPSendHQ
         End If
     End Sub
 
-    Private Sub chkDownloadPDF_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkDownloadPDF_CheckedChanged(sender As Object, e As EventArgs) Handles chkDownloadPDF.CheckedChanged
         '-----------------------------------------------------------------------------
         On Error Resume Next
         If chkDownloadPDF.Checked = True Then
@@ -49,7 +49,7 @@ Partial Public Class fmAPSendHQ
         End If
     End Sub
 
-    Private Sub chkPassiveMode_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkPassiveMode_CheckedChanged(sender As Object, e As EventArgs) Handles chkPassiveMode.CheckedChanged
         '-----------------------------------------------------------------------------
         On Error Resume Next
         If chkPassiveMode.Checked = True Then
@@ -60,7 +60,7 @@ Partial Public Class fmAPSendHQ
         End If
     End Sub
 
-    Private Sub chkNoClear_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkNoClear_CheckedChanged(sender As Object, e As EventArgs) Handles chkNoClear.CheckedChanged
         '-----------------------------------------------------------------------------
         On Error Resume Next
         If chkNoClear.Checked = True Then
@@ -71,7 +71,7 @@ Partial Public Class fmAPSendHQ
     End Sub
 
 
-    Private Sub cmdSendStore_Click(sender As Object, e As EventArgs)
+    Private Sub cmdSendStore_Click(sender As Object, e As EventArgs) Handles cmdSendStore.Click
         '---------------------------------------------------------
         On Error GoTo ERR_PROC
         Dim vCmd As String
@@ -112,7 +112,7 @@ ERR_PROC:
     End Sub
 
 
-    Private Sub cmdPingTest_Click(sender As Object, e As EventArgs)
+    Private Sub cmdPingTest_Click(sender As Object, e As EventArgs) Handles cmdPingTest.Click
         '------------------------------------------------------------------
         On Error GoTo ERR_PROC
         Dim I As Integer
@@ -134,7 +134,7 @@ ERR_PROC:
     End Sub
 
 
-    Private Sub cmdTestHinet_Click(sender As Object, e As EventArgs)
+    Private Sub cmdTestHinet_Click(sender As Object, e As EventArgs) Handles cmdTestHinet.Click
         '---------------------------------------------------------------
         On Error Resume Next
         Dim vCmd As String
@@ -143,7 +143,7 @@ ERR_PROC:
     End Sub
 
 
-    Private Sub cmdPingHostIP_Click(sender As Object, e As EventArgs)
+    Private Sub cmdPingHostIP_Click(sender As Object, e As EventArgs) Handles cmdPingHostIP.Click
         '-----------------------------------------------------------------------
         On Error GoTo ERR_PROC
         Dim I As Integer
@@ -261,7 +261,7 @@ ERR_PROC:
     End Sub
 
 
-    Private Sub cmdMatOrder_Click(sender As Object, e As EventArgs)
+    Private Sub cmdMatOrder_Click(sender As Object, e As EventArgs) Handles cmdMatOrder.Click
         '--------------------------------------------------------------------
         On Error GoTo ERR_PROC
 
@@ -278,7 +278,7 @@ ERR_PROC:
     End Sub
 
 
-    Private Sub lblDate_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub lblDate_DoubleClick(sender As Object, e As EventArgs) Handles lblDate.DoubleClick
         '------------------------------------------------------------
         On Error GoTo ERR_PROC
         Dim vFldNames, vFldValues As String
@@ -304,7 +304,7 @@ ERR_PROC:
         Resume Next
     End Sub
 
-    Private Sub lblMode_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub lblMode_DoubleClick(sender As Object, e As EventArgs) Handles lblMode.DoubleClick
         '------------------------------------------------------------
         On Error GoTo ERR_PROC
         Dim vFldNames, vFldValues As String
@@ -629,7 +629,7 @@ ERR_PROC:
 
     End Sub
 
-    Private Sub chkSendHostIP2_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkSendHostIP2_CheckedChanged(sender As Object, e As EventArgs) Handles chkSendHostIP2.CheckedChanged
         '------------------------------------------------------------------
         If chkSendHostIP2.Checked = True Then
             SaveSetting("BK3", "BKSendBHQ", "chkSendHostIP2", "Y")

@@ -535,7 +535,7 @@ L1:
         If mvShiftMatRpt = "Y" Then
             txtOrderNo.Text = ""
             cmdQuery.Visible = True
-        ElseIf mvShiftMatRpt = "Y" Then
+        Else
             txtOrderNo.Text = "1"
             cmdQuery.Visible = False
         End If
@@ -1339,7 +1339,7 @@ L1:
                 fgTmp(I, 4) = lsItemRemark
                 fgTmp(I, 2) = lsRemark
                 fgTmp(I, 6) = lsRemark2
-                fgTmp(I, 10) = "PO:" & lnDocNo
+                fgTmp(I, FGTMP_RNo) = "PO:" & lnDocNo
 
                 lrsTemp.MoveNext()
             Loop
