@@ -23,7 +23,9 @@ Public Class FitsFTP
         msUser = psUser
         msPassword = psPassword
         mbPassive = (UCase(Trim(psPassive)) = "Y")
+        ' An empty port is the saved FtpPort, else 21.
         msPort = Trim(psPort)
+        If msPort = "" Then msPort = Trim(GetSetting("BKSendBHQ", "FTP", "FtpPort", ""))
         If msPort = "" Then msPort = "21"
     End Sub
 

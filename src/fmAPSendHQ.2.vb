@@ -20,6 +20,8 @@ Partial Public Class fmAPSendHQ
                 GoTo endPrc
             End If
         End If
+        ' Under Mono, files move only by full path: C:\BK35\DAT is a folder under the working one.
+        vDir = IO.Path.GetFullPath(vDir)
         Dim vLogDir As String
         Dim vEXEdir As String
         vLogDir = GetPath(vDir) & "\LOG"

@@ -39,6 +39,8 @@ Partial Public Class fmAPSendHQ
             WriteLog(lsMsg)
             Exit Sub
         End If
+        ' Under Mono, files move only by full path (see cmdExec_Click).
+        lsDir = IO.Path.GetFullPath(lsDir)
 
         loFileList = New List(Of String)
         Dim loDirInfo As New System.IO.DirectoryInfo(lsDir)
@@ -245,6 +247,7 @@ ErrorHandler:
                 If loPO_H.UpdDate = "" OrElse loPO_H.UpdDate = "NULL" Then
                     '   do not delete 
                     lsMsg = _T("接收訂單", "") & ":" & loPO_H.OrderNo & _T("已在資料庫.", "")
+                    loRs.MoveNext() : Continue Do
                 Else
                     '   delete it .. 
                     vSQL = "Delete From PO_H Where OrderNo = " & QuotStr(loPO_H.OrderNo, False)

@@ -767,7 +767,10 @@ L1:
 
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
         On Error Resume Next
-        ' Hides the form instead of closing it, so the instance and its state remain.
+        ' Hides the form instead of closing it, so the instance and its state remain. The dialog
+        ' result ends ShowDialog as Hide does on Windows; under Mono Hide alone leaves the main
+        ' window disabled.
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Hide()
     End Sub
 

@@ -18,6 +18,7 @@ Public Class frmVSPBlank
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         Text = Trim(fvHeader & " " & fvProgID)
         If Text = "" Then Text = _T("預覽列印")
+        ActiveControl = cmdClose
         MyBase.OnLoad(e)
     End Sub
 

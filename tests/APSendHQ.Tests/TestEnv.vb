@@ -6,8 +6,9 @@
 ''' the loopback server the test command runs on port 2121.
 ''' </summary>
 Public Module TestEnv
-    Public Const STORE_DB As String = "Host=127.0.0.1;Port=5432;Username=bk35;Password=bk35;Database=apsendhq_test"
-    Public Const MENU_DB As String = "Host=127.0.0.1;Port=5432;Username=bk35;Password=bk35;Database=apsendhq_menu_test"
+    Public ReadOnly Id As String = Environment.GetEnvironmentVariable("APSENDHQ_TEST_ID")
+    Public ReadOnly STORE_DB As String = "Host=127.0.0.1;Port=5432;Username=bk35;Password=bk35;Database=apsendhq_test" & Id
+    Public ReadOnly MENU_DB As String = "Host=127.0.0.1;Port=5432;Username=bk35;Password=bk35;Database=apsendhq_menu_test" & Id
     Public Const HQ_DB As String = "Host=127.0.0.1;Port=3504;Username=idsa;Password=YOUR_PASSWORD;Database=idsa"
     Public ReadOnly Root As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.."))
     Public ReadOnly FtpRoot As String = Environment.GetEnvironmentVariable("APSENDHQ_TEST_FTP")
@@ -19,7 +20,7 @@ Public Module TestEnv
         If Not mbReady Then
             Dim loAdmin As New FitsConnection("Host=127.0.0.1;Port=5432;Username=bk35;Password=bk35;Database=postgres")
             loAdmin.Open()
-            For Each lsDb As String In {"apsendhq_test", "apsendhq_menu_test"}
+            For Each lsDb As String In {"apsendhq_test" & Id, "apsendhq_menu_test" & Id}
                 loAdmin.Execute("DROP DATABASE IF EXISTS " & lsDb)
                 loAdmin.Execute("CREATE DATABASE " & lsDb)
             Next
@@ -47,7 +48,7 @@ Public Module TestEnv
         If IO.Directory.Exists(lsRegistry) Then IO.Directory.Delete(lsRegistry, True)
         SaveSetting("SYS", "ID", "IDMENUCNTSTR", MENU_DB)
         SaveSetting("AP7", "APSendHQ", "txtDir", DatDir)
-        For Each lsKV As String In {"FtpHostIP=127.0.0.1", "FtpUserName=store", "FtpPassword=store", "SendDir=StoreUp", "GetDir=StoreGet", "FtpPort=2121", "HostIP2=127.0.0.1", "FtpPort2=2121"}
+        For Each lsKV As String In {"FtpHostIP=127.0.0.1", "FtpUserName=store", "FtpPassword=store", "SendDir=StoreUp", "GetDir=StoreGet", "FtpPort=" & (2121 + Val(Id)), "HostIP2=127.0.0.1", "FtpPort2=" & (2121 + Val(Id))}
             SaveSetting("BKSendBHQ", "FTP", Split(lsKV, "=")(0), Split(lsKV, "=")(1))
         Next
 
@@ -71,7 +72,7 @@ Public Module TestEnv
     End Function
 
     Public Function ErrFile() As String
-        Return IIf(IO.File.Exists(gERRFile), IO.File.ReadAllText(gERRFile), "")
+        Return If(IO.File.Exists(gERRFile), IO.File.ReadAllText(gERRFile), "")
     End Function
 End Module
 
@@ -98,8 +99,12 @@ Public Class Dialogs
         For Each loForm As Form In Application.OpenForms
             If Not loForm.Visible Or Not loForm.Modal Then Continue For
             Dim lsText As String = String.Join(" ", Texts(loForm))
-            Dim lsStep As String = IIf(moSteps.Count > 0, moSteps.Peek, "cmdOK")
+            Dim lsStep As String = If(moSteps.Count > 0, moSteps.Peek, "cmdOK")
             Dim loCtl() As Control = loForm.Controls.Find(Split(lsStep, "=")(0), True)
+            ' Mono's own dialogs (MsgBox, folder and file pickers) have unnamed buttons: "Yes", "OK", "Open".
+            For Each loBtn As Control In loForm.Controls
+                If loCtl.Length = 0 AndAlso TypeOf loBtn Is Button AndAlso loBtn.Text = lsStep Then loCtl = {loBtn}
+            Next
             If loCtl.Length = 0 Then loCtl = loForm.Controls.Find("cmdOK", True)
             If loCtl.Length = 0 Then Continue For
             If moSteps.Count > 0 Then moSteps.Dequeue()
