@@ -4,4 +4,6 @@
 PORT=${1:-21}
 ROOT=${2:-$(cd "$(dirname "$0")/.." && pwd)/run/ftp}
 mkdir -p "$ROOT"/{StoreUp,StoreGet,StoreSS,StoreDD}
+# Head office's server takes folder names without regard to case (the test script says Storedd).
+ln -sfn StoreDD "$ROOT/Storedd"
 exec /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p "$PORT" -w -d "$ROOT" -u store -P store
