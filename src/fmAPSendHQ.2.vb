@@ -64,6 +64,7 @@ Partial Public Class fmAPSendHQ
             GoTo endPrc
         End If
         If vFTP.ChDir("/" & vFTP.SendDir) = False Then
+            vMsg = _T("無法CD到目錄:" & vFTP.SendDir, "")
             frmMsg.ShowMsg(vMsg)
             GoTo endPrc
         End If
@@ -142,6 +143,7 @@ showResult:
         DisplblMsg(lblMsg, vMsg)
         DoEvents()
         If vFTP.ChDir("/" & vFTP.GetDir) = False Then
+            vMsg = _T("無法CD到目錄:" & vFTP.GetDir, "")
             frmMsg.ShowMsg(vMsg)
             GoTo endPrc
         End If

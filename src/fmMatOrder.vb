@@ -1182,6 +1182,7 @@ L1:
         ' When the quantity reaches zero or less, the line is removed rather than kept at zero.
         If ldQty <= 0 Then
             fgTmp.RemoveItem(liRow)
+            CalcTotal()
         Else
             fgTmp(liRow, 4) = ldQty
             CalcTotal()

@@ -165,6 +165,7 @@ Public Class MatOrderTests
         Assert.Equal(3, loForm.fgTmp.Rows)
         loForm.cmdQtyMinus.PerformClick()
         Assert.Equal(2, loForm.fgTmp.Rows)
+        Assert.Equal("總數量:12 ", loForm.lblTotal.Text)
         loForm.fgTmp.Row = 1
         Using New Dialogs("txtInput=abc", "cmdOK")
             loForm.cmdQty.PerformClick()

@@ -316,6 +316,13 @@ Public Class SendReceiveTests
             Assert.True(loForm.cmdExec.Visible And loForm.Enabled)
         Next
         loForm.txtFtpHostIP.Text = "127.0.0.1"
+        For Each lsDir As String In {"SendDir", "GetDir"}
+            SaveSetting("BKSendBHQ", "FTP", lsDir, "NoSuch" & lsDir)
+            Run(loForm)
+            Assert.True(Shown("無法CD到目錄:NoSuch" & lsDir))
+            Assert.True(loForm.cmdExec.Visible And loForm.Enabled)
+            SaveSetting("BKSendBHQ", "FTP", lsDir, If(lsDir = "SendDir", "StoreUp", "StoreGet"))
+        Next
         SaveSetting("BKSendBHQ", "FTP", "FtpPort", "1")
         Run(loForm)
         Assert.True(Shown("無法開啟FTP 伺服器"))
