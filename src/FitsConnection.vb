@@ -10,6 +10,7 @@ Public Class FitsConnection
     Public SQL As String = ""
     Private msCntStr As String
     Private moCnx As NpgsqlConnection
+    Private moTrans As NpgsqlTransaction
 
     Public Sub New(ByVal psCntStr As String)
         msCntStr = psCntStr
@@ -30,7 +31,36 @@ ErrorHandler:
     Public Sub Close()
         If moCnx IsNot Nothing Then moCnx.Close()
         moCnx = Nothing
+        moTrans = Nothing
     End Sub
+
+    ''' <summary>
+    ''' Starts a transaction: what runs next on this connection is kept by CommitTrans, or undone
+    ''' by RollbackTrans (which does nothing when none is open).
+    ''' </summary>
+    Public Sub BeginTrans()
+        If moCnx Is Nothing Then Open()
+        moTrans = moCnx.BeginTransaction()
+    End Sub
+
+    Public Sub CommitTrans()
+        Dim loTrans As NpgsqlTransaction = moTrans
+        moTrans = Nothing
+        If loTrans IsNot Nothing Then loTrans.Commit()
+    End Sub
+
+    Public Sub RollbackTrans()
+        Dim loTrans As NpgsqlTransaction = moTrans
+        moTrans = Nothing
+        If loTrans IsNot Nothing Then loTrans.Rollback()
+    End Sub
+
+    ''' <summary>True while a transaction that BeginTrans started is open.</summary>
+    Public ReadOnly Property InTrans As Boolean
+        Get
+            Return moTrans IsNot Nothing
+        End Get
+    End Property
 
     ''' <summary>Runs psSQL (SQL when empty); a query's rows come back, others give piRecAffected.</summary>
     Public Function Execute(Optional ByVal psSQL As String = "", Optional ByRef piRecAffected As Integer = 0) As FitsRS

@@ -27,6 +27,27 @@ Public Module FitsDB
         Return "'" & Replace("" & psText, "'", "''") & "'"
     End Function
 
+    ''' <summary>
+    ''' A table or column name that a file gives, as a quoted SQL name: lower case, as PostgreSQL
+    ''' keeps unquoted names.
+    ''' </summary>
+    Public Function QuotName(ByVal psName As String) As String
+        Return """" & Replace(LCase(Trim(psName)), """", """""") & """"
+    End Function
+
+    ''' <summary>
+    ''' The value that a field written as SQL stands for, to be passed as a parameter: NULL is
+    ''' Nothing, 'text' is the text inside the quotes, anything else is as written.
+    ''' </summary>
+    Public Function SQLValue(ByVal psField As String) As String
+        Dim lsField As String = Trim("" & psField)
+        If UCase(lsField) = "NULL" Then Return Nothing
+        If Len(lsField) >= 2 And LeftFS(lsField, 1) = "'" And RightFS(lsField, 1) = "'" Then
+            Return Replace(Mid(lsField, 2, Len(lsField) - 2), "''", "'")
+        End If
+        Return lsField
+    End Function
+
     Public Function QuotDate(ByVal pvDate As Object, Optional ByVal psFormat As String = "") As String
         If Not IsDate(pvDate) Then Return "NULL"
         If psFormat = "" Then psFormat = "yyyy/MM/dd HH:mm:ss"
@@ -90,7 +111,7 @@ ErrorHandler:
         If poCnx Is Nothing Then poCnx = goFC
         Using loReader As New IO.StreamReader(psFile, System.Text.Encoding.Default)
             loFields = SplitCSV(loReader.ReadLine)
-            lsSQL = "INSERT INTO " & psTable & " (" & Join(loFields.ToArray, ",") & ") VALUES ("
+            lsSQL = "INSERT INTO " & psTable & " (" & Join(loFields.ConvertAll(AddressOf QuotName).ToArray, ",") & ") VALUES ("
             For liI = 0 To loFields.Count - 1
                 lsSQL = lsSQL & IIf(liI > 0, ",", "") & "@p" & liI
             Next
@@ -110,11 +131,15 @@ ErrorHandler:
     Private Function InsertLine(ByVal poCnx As FitsConnection, ByVal psSQL As String, ByVal piFields As Integer, ByVal psLine As String) As Boolean
         On Error GoTo ErrorHandler
         Dim loValues As List(Of String) = SplitCSV(psLine)
+        ' In a transaction a refused line is undone alone, and the lines after it still load.
+        If poCnx.InTrans Then poCnx.Execute("SAVEPOINT InsertLine")
         If loValues.Count <> piFields Then Err.Raise(9, , "field count")
         poCnx.ExecuteParams(psSQL, 0, loValues.ToArray)
+        If poCnx.InTrans Then poCnx.Execute("RELEASE SAVEPOINT InsertLine")
         Return True
 ErrorHandler:
         ErrorSave("LoadText2DB", psLine)
+        If poCnx.InTrans Then poCnx.Execute("ROLLBACK TO SAVEPOINT InsertLine; RELEASE SAVEPOINT InsertLine")
         Return False
     End Function
 
@@ -135,7 +160,7 @@ ErrorHandler:
                 If Trim(lsLine) = "" Or LeftFS(lsLine, 8) = "FILEDATE" Or LeftFS(lsLine, 8) = "TABLECSV" Then Continue Do
                 If loFields Is Nothing Then
                     loFields = SplitCSV(UCase(lsLine))
-                    lsSQL = "INSERT INTO xxCode (" & Join(loFields.ToArray, ",") & ") VALUES ("
+                    lsSQL = "INSERT INTO xxCode (" & Join(loFields.ConvertAll(AddressOf QuotName).ToArray, ",") & ") VALUES ("
                     For liI = 0 To loFields.Count - 1
                         lsSQL = lsSQL & IIf(liI > 0, ",", "") & "@p" & liI
                     Next

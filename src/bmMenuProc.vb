@@ -73,9 +73,9 @@ Module bmMenuProc
             vMenuItem.TypeNo = V(0)
             If ValFS(vMenuItem.TypeNo) < 10000 Then
                 vSQL = "Select RNo FROM MENUTYPE "
-                vSQL = vSQL & " WHERE TypeNo = " & vMenuItem.TypeNo
+                vSQL = vSQL & " WHERE TypeNo = @p0"
 
-                R = goFC.Execute(vSQL)
+                R = goFC.ExecuteParams(vSQL, 0, vMenuItem.TypeNo)
                 If R.EOF Then
                     vMsg = _T("變價檔項目類別無法對應, Line:") & vLineCnt + 1
                     WriteLog(vMsg)
@@ -107,9 +107,9 @@ Module bmMenuProc
             If ValFS(vMenuItem.ItemNo) = 0 And ValFS(vMenuItem.TypeNo) < 10000 Then
                 '先刪除已存在與類別不合的同一品名資料
                 vSQL = "Delete FROM MENUITEM "
-                vSQL = vSQL & " WHERE TypeNo = " & vMenuItem.TypeNo
+                vSQL = vSQL & " WHERE TypeNo = @p0"
                 vSQL = vSQL & "   AND ItemName = " & QuotStr(vMenuItem.ItemName)
-                goFC.Execute(vSQL)
+                goFC.ExecuteParams(vSQL, 0, vMenuItem.TypeNo)
                 If gvCustApp = "TALNONOR" Then
                     vMsg = _T("刪除項目:") & vMenuItem.ItemCode & _T(", 品名:") & vMenuItem.ItemName & _T(", 類別代號:") & vMenuItem.TypeNo
                     WriteLog(vMsg)
@@ -146,22 +146,22 @@ Module bmMenuProc
                 Else
                     '檢查品名類別是否存在無項目代號
                     vSQL = "Select RNo, ItemNo FROM MENUITEM "
-                    vSQL = vSQL & " WHERE TypeNo = " & vMenuItem.TypeNo
+                    vSQL = vSQL & " WHERE TypeNo = @p0"
                     vSQL = vSQL & "   AND ItemName = " & QuotStr(vMenuItem.ItemName)
-                    R = goFC.Execute(vSQL)
+                    R = goFC.ExecuteParams(vSQL, 0, vMenuItem.TypeNo)
                     If R.EOF Then
                         '檢查項目代號是否存在無品名類別
                         vSQL = "Select RNo, ItemNo FROM MENUITEM "
-                        vSQL = vSQL & " WHERE TypeNo = " & vMenuItem.TypeNo
+                        vSQL = vSQL & " WHERE TypeNo = @p0"
                         vSQL = vSQL & "   AND ItemNo = " & QuotStr(vMenuItem.ItemNo)
-                        R = goFC.Execute(vSQL)
+                        R = goFC.ExecuteParams(vSQL, 0, vMenuItem.TypeNo)
                         If R.EOF Then
                         Else
                             '檢查如果最大項目代號
                             vSQL = "Select Max(ItemNo) as MaxNo FROM MENUITEM"
-                            vSQL = vSQL & " WHERE TypeNo = " & vMenuItem.TypeNo
+                            vSQL = vSQL & " WHERE TypeNo = @p0"
                             vSQL = vSQL & "   And ItemNo < 900 "
-                            R = goFC.Execute(vSQL)
+                            R = goFC.ExecuteParams(vSQL, 0, vMenuItem.TypeNo)
                             vItemNo = CType(ValFS(R("MaxNo") & "") + 1, Integer)
                             vMenuItem.ItemNo = vItemNo
                         End If
@@ -244,6 +244,7 @@ Err_Handler:
         Dim vFld_TypeNo As Integer      '欄位指標 Delete
         Dim vFld_CtrlFlag As Integer    '欄位指標 Delete
         Dim vFld_TypeName As Integer    '欄位指標 Delete
+        Dim vValues() As String         '新增資料的值
 
         ProcTCfile = False
 
@@ -270,6 +271,8 @@ Err_Handler:
                 vFld_TypeNo = -1
                 vFld_CtrlFlag = -1
                 vFld_TypeName = -1
+                vFld_ItemName = -1
+                vFld_ItemType = -1
 
                 V = Split(vFLine, ",")
                 For vI = 0 To UBound(V)
@@ -294,9 +297,9 @@ Err_Handler:
                         End Select
                     End If
                     If vI = 0 Then
-                        vOldFields = V(0)
+                        vOldFields = QuotName(V(0))
                     Else
-                        vOldFields = vOldFields & "," & V(vI)
+                        vOldFields = vOldFields & "," & QuotName(V(vI))
                     End If
 NextFld:
                 Next
@@ -323,12 +326,12 @@ NextFld:
                     vItemname = ""
                 End If
 
-                vSQL = "Delete from menutype where typeno = " & vTypeno
-                goFC.Execute(vSQL)
-                vSQL = "Delete from menunote where typeno = " & vTypeno
-                goFC.Execute(vSQL)  '關聯備註檔
-                vSQL = "Delete from menuitem where typeno = " & vTypeno
-                goFC.Execute(vSQL)  '關聯項目檔
+                vSQL = "Delete from menutype where typeno = @p0"
+                goFC.ExecuteParams(vSQL, 0, SQLValue(vTypeno))
+                vSQL = "Delete from menunote where typeno = @p0"
+                goFC.ExecuteParams(vSQL, 0, SQLValue(vTypeno))  '關聯備註檔
+                vSQL = "Delete from menuitem where typeno = @p0"
+                goFC.ExecuteParams(vSQL, 0, SQLValue(vTypeno))  '關聯項目檔
 
                 If vItemname = "*DELETE*" Then
                     GoTo NextLine
@@ -336,6 +339,7 @@ NextFld:
             End If
 
             '新增資料
+            ReDim vValues(UBound(V))
             For vI = 0 To UBound(V)
                 If Trim(vTName) = "MENUTYPE" Then
                     Select Case vI
@@ -352,32 +356,34 @@ NextFld:
                 If LeftFS(V(vI), 1) = "#" Then
                     V(vI) = Replace(V(vI), "#", "'")
                 End If
+                vValues(vI) = SQLValue(V(vI))
 
                 If vI = 0 Then
-                    vNewFields = V(0)
+                    vNewFields = "@p0"
                 Else
-                    vNewFields = vNewFields & "," & V(vI)
+                    vNewFields = vNewFields & ",@p" & vI
                 End If
 NextVI:
             Next
 
-            vKF = UnQuot(V(vFld_ItemType))
+            vKF = ""
+            If vFld_ItemType > -1 Then vKF = UnQuot(V(vFld_ItemType))
 
             If vKF = "S1" Or vKF = "SN" Then
-                vRemark = V(vFld_ItemName)
+                vRemark = vValues(vFld_ItemName)
 
                 vSQL = "Delete from menuitem where typeno > 10000 "
-                vSQL = vSQL & " and remark = " & vRemark
+                vSQL = vSQL & " and remark = @p0"
 
-                goFC.Execute(vSQL)
+                goFC.ExecuteParams(vSQL, 0, vRemark)
                 DoEvents()
             End If
 
-            vSQL = "INSERT INTO " & vTName
+            vSQL = "INSERT INTO " & QuotName(vTName)
             vSQL = vSQL & " ( " & vOldFields & " ) "
             vSQL = vSQL & " Values ( " & vNewFields & " ) "
 
-            goFC.Execute(vSQL)
+            goFC.ExecuteParams(vSQL, 0, vValues)
 
 NextLine:
         Loop

@@ -96,7 +96,7 @@ Partial Public Class fmAPSendHQ
                 vErrMsg = _T("檔案不存在")
             Else
                 If UCase(LeftFS(vGridKey, 6)) = "DONGLE" Then
-                    If vFTP.PutFile(vGridKey, vFile, vErrMsg) <> 0 Then
+                    If vFTP.PutFile(vFile, vGridKey, vErrMsg) = False Then
                         If vErrMsg = "" Then
                             vErrMsg = _T("FTP失敗")
                         End If
@@ -161,12 +161,18 @@ showResult:
                 WriteAPLog("BKSendBHQ", "FTP", _T("下載更新檔案:") & vGetFiles(vII))
                 '*** Process Promote file
                 If LeftFS(vLoadFile, 2) = "PP" Then
+                    goFC.BeginTrans()
                     vSQL = "delete from promol2 "
                     goFC.Execute(vSQL)
 
                     Dim vCnt As Integer = 0
                     Dim vErr As Integer = 0
-                    LoadText2DB(vDir & "\" & vLoadFile, "PromoL2", gCnt, vCnt, vErr)
+                    ' A load that fails keeps the promotions there were, and the file for the next run.
+                    If LoadText2DB(vDir & "\" & vLoadFile, "PromoL2", gCnt, vCnt, vErr) = False Then
+                        goFC.RollbackTrans()
+                        Continue For
+                    End If
+                    goFC.CommitTrans()
                     vOKFile = vDir & "\" & GetFileNameNoExt(vLoadFile) & "_OK.TXT"
                     If FileExists(vOKFile) Then
                         Kill(vOKFile)
@@ -387,12 +393,14 @@ showResult:
                     DoEvents()
 
                     Dim vnError As Integer = 0
+                    goFC.BeginTrans()
                     vSQL = "DELETE FROM Cust "
                     goFC.Execute(vSQL, vnError)
                     vMsg = _T(" 客戶主檔清除, 資料筆數: ") & CStr(vnError)
                     DisplblMsg(lblMsg, vMsg)
 
                     If LoadText2DB(vStoreCustfile, "CUST", gCnt, vProcCnt, vErrCnt) = True Then
+                        goFC.CommitTrans()
                         vMsg = "sCustFile: " & vProcCnt
 
                         WriteAPLog(App.EXEName, "Cust", vMsg)
@@ -403,6 +411,7 @@ showResult:
                         DisplblMsg(lblMsg, vMsg)
                         SaveSetting("BK35", App.EXEName, "CustFileDate", vStoreMenuFileDate)
                     Else
+                        goFC.RollbackTrans()
                         vMsg = _T(" 客戶主檔載入失敗, 處理資料筆數: ") & vProcCnt
                         DisplblMsg(lblMsg, vMsg)
                     End If
@@ -527,6 +536,7 @@ showResult:
         End If
 endPrc:
         On Error Resume Next
+        goFC.RollbackTrans()
         vFTP.Close()
         cmdExec.Visible = True
         Me.Enabled = True

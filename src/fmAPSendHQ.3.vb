@@ -97,6 +97,8 @@ Partial Public Class fmAPSendHQ
             If loFtp.PutFile(lsDir & "\" & lsPOFile, lsPOFile, lsMsg) = False Then
                 lsMsg = _T("上傳失敗", "") & lsUploadFile & "[" & GetComputerName() & "]"
                 WriteLog(lsMsg)
+                ' A file that failed stays in the folder, to be sent again next time.
+                Continue For
             Else
                 lsMsg = _T("上傳OK", "") & lsUploadFile & "[" & GetComputerName() & "]"
                 WriteLog(lsMsg)
@@ -109,10 +111,10 @@ Partial Public Class fmAPSendHQ
             End If
 
         Next
-        loFtp.Close()
 
 L0:
         On Error Resume Next
+        loFtp.Close()
         Exit Sub
 ErrorHandler:
         Call ErrorProc("SendPOFile")
@@ -146,14 +148,18 @@ ErrorHandler:
             Else
                 Continue For
             End If
+            FitsDB.goFC.BeginTrans()
             vSQL = "DELETE FROM " & lsFileNameNoExt
             FitsDB.goFC.Execute(vSQL, vRecAffected)
             lsMsg = lsFileNameNoExt & _T(" 清除筆數: ", "") & vRecAffected
             Call DisplblMsg(lblMsg, lsMsg, 0)
             If LoadText2DB(lsFileName, lsFileNameNoExt, gCnt, liSuccess, liFailure) Then
+                FitsDB.goFC.CommitTrans()
                 lsMsg = lsFileNameNoExt & "" & _T("載入", "") & liSuccess & _T("筆資料OK.", "")
                 Call DisplblMsg(lblMsg, lsMsg, 0)
             Else
+                ' The table keeps the rows it had.
+                FitsDB.goFC.RollbackTrans()
                 lsMsg = lsFileNameNoExt & "" & _T("載入第", "") & liSuccess & _T("筆後失敗", "")
                 Call DisplblMsg(lblMsg, lsMsg, 0)
             End If
@@ -161,6 +167,7 @@ ErrorHandler:
         Next
 
 L1:     On Error Resume Next
+        FitsDB.goFC.RollbackTrans()
         Exit Sub
 ErrorHandler:
         Call ErrorProc("cmdLoadMenu_Click")
@@ -311,6 +318,7 @@ ErrorHandler:
 
 L0:
         On Error Resume Next
+        loRMDB.Close()
         cmdDownLoadPO.Visible = True
         Exit Sub
 
@@ -446,6 +454,7 @@ ErrorHandler:
         Loop
 L0:     On Error Resume Next
         loStream.Close()
+        loCnx.Close()
 
         Exit Sub
 ErrorHandler:

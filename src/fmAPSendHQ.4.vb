@@ -24,6 +24,8 @@ Partial Public Class fmAPSendHQ
 
         vExecStatus = False
         reader = New StreamReader(pvFileName, System.Text.Encoding.Default)
+        ' The whole file loads, or nothing of it: a failure undoes every table it emptied.
+        goFC.BeginTrans()
         n = 0
         Do While Not reader.EndOfStream
 
@@ -40,7 +42,7 @@ Partial Public Class fmAPSendHQ
                     If 1 = 1 Then '論是New table or Existing, Truncate to Zero
                         'SET TO ZERO
                         j = 0 : lok = False
-                        vSQL = "Delete from " & vTableCsv : goFC.Execute(vSQL, 0)
+                        vSQL = "Delete from " & QuotName(vTableCsv) : goFC.Execute(vSQL, 0)
 
                         '123,PizzaCategory1
                         cRecord = reader.ReadLine() : n = n + 1
@@ -50,9 +52,9 @@ Partial Public Class fmAPSendHQ
                         aryString = Split(cRecord, ",")
                         For i = 0 To UBound(aryString)
                             If i = 0 Then 'Field名稱
-                                vFieldList = aryString(0)
+                                vFieldList = QuotName(aryString(0))
                             Else '累加
-                                vFieldList = vFieldList & "," & aryString(i)
+                                vFieldList = vFieldList & "," & QuotName(aryString(i))
                             End If
                         Next
 
@@ -67,26 +69,29 @@ Partial Public Class fmAPSendHQ
                 For i = 0 To UBound(aryString)
                     If Len(aryString(i)) < 1 Then aryString(i) = "NULL"
                     If LeftFS(aryString(i), 1) = "#" Then aryString(i) = Replace(aryString(i), "#", "'")
+                    aryString(i) = SQLValue(aryString(i))
                     If i = 0 Then 'Field名稱
-                        vFieldValue = aryString(i)
+                        vFieldValue = "@p" & i
                     Else '累加
-                        vFieldValue = vFieldValue & "," & aryString(i)
+                        vFieldValue = vFieldValue & ",@p" & i
                     End If
                 Next
 
                 j = j + 1
 
-                vSQL = "INSERT INTO " & vTableCsv
+                vSQL = "INSERT INTO " & QuotName(vTableCsv)
                 vSQL = vSQL & " ( " & vFieldList & " ) " 'PizzaCategoryID 自動
                 vSQL = vSQL & " Values ( " & vFieldValue & " ) "
-                goFC.Execute(vSQL, 0)
+                goFC.ExecuteParams(vSQL, 0, CType(aryString, String()))
             End If
         Loop
+        goFC.CommitTrans()
         WriteAPLog(App.EXEName, "StoreMenu", _T("載入分店共用資料檔OK", ""), Nothing)
         vExecStatus = True
         LoadStoreMenu = True
 ExitHere:
         On Error Resume Next
+        goFC.RollbackTrans()
         reader.Close()
         Return LoadStoreMenu
 ErrorHandler:

@@ -83,11 +83,11 @@ Partial Public Class fmAPSendHQ
             Exit Sub
         End If
         ' The script is overwritten on every click. ftp -s reads it line by line, and the two
-        ' lines after OPEN are the login name and password.
+        ' lines after OPEN are the login name and password, taken from the settings.
         Using vFile = New System.IO.StreamWriter("C:\FTP.TXT", False)
             vFile.WriteLine("OPEN " & txtFtpHostIP.Text)
-            vFile.WriteLine("store")
-            vFile.WriteLine("store")
+            vFile.WriteLine(GetSetting("BKSendBHQ", "FTP", "SendStoreUser", "store"))
+            vFile.WriteLine(GetSetting("BKSendBHQ", "FTP", "SendStorePassword", "store"))
             vFile.WriteLine("pwd")
             vFile.WriteLine("dir")
             vFile.WriteLine("cd Storedd")
@@ -95,9 +95,9 @@ Partial Public Class fmAPSendHQ
             vFile.WriteLine("quit")
         End Using
 
-        ' /k keeps the console open so the ftp output can be read. Process.Start does not wait for
-        ' it to finish.
-        vCmd = " /k ftp -s:C:\FTP.TXT"
+        ' /k keeps the console open so the ftp output can be read; the script, which holds the
+        ' password, is deleted once ftp ends. Process.Start does not wait for it to finish.
+        vCmd = " /k ftp -s:C:\FTP.TXT & del C:\FTP.TXT"
         Process.Start("cmd", vCmd)
 
 
@@ -377,6 +377,7 @@ ERR_PROC:
 
             ' 提取主要欄位值
             OpDate = UnQuot(vAry(1))
+            isHold = ""
             If UBound(vAry) > 3 Then isHold = UnQuot(vAry(4))
             ' The order number is the date as yyMMdd, then "-H0", then the fifth field. For
             ' example, a fifth field of "2" gives six date digits followed by "-H02".

@@ -335,6 +335,7 @@ Public Class MainWindowTests
             Pause(0.1)
         Next
         Assert.StartsWith("/k ftp -s:C:", IO.File.ReadAllText(lsArgs))
+        Assert.Contains(" & del C:", IO.File.ReadAllText(lsArgs))
 
         IO.File.Delete("C:/FTP.TXT")
         loForm.txtFtpHostIP.Text = ""

@@ -61,14 +61,16 @@ Public Class SendReceiveTests
         TestEnv.Reset()
         Put(DatDir & "/DD20261215_001.txt", "dd")
         Put(DatDir & "/../EXE/ADD1.txt", "added")
+        Put(DatDir & "/../EXE/DONGLE1.txt", "key")
         Dim loForm As fmAPSendHQ = Open()
         loForm.txtDir.Text = "C:\BK35\DAT"   ' the default folder, under the working folder
         loForm.fgList.AddItem(DatDir & "/../EXE/ADD1.txt" & vbTab)
         loForm.fgList.AddItem("DDGONE.txt" & vbTab)
+        loForm.fgList.AddItem(DatDir & "/../EXE/DONGLE1.txt" & vbTab)
         Run(loForm)
-        Assert.Equal("上傳OK|上傳OK|檔案不存在", Grid(loForm.fgList, 1))
+        Assert.Equal("上傳OK|上傳OK|檔案不存在|上傳OK", Grid(loForm.fgList, 1))
         Assert.Equal("dd" & vbCrLf, IO.File.ReadAllText(FtpRoot & "/StoreUp/DD20261215_001.txt"))
-        Assert.True(Has("StoreUp/ADD1.txt"))
+        Assert.True(Has("StoreUp/ADD1.txt") And Has("StoreUp/DONGLE1.txt"))
         Assert.False(Has(DatDir & "/DD20261215_001.txt"))
         Assert.True(Has(LogDir() & "/DD20261215_001.txt"))
         Assert.True(Has(DatDir & "/../EXE/ADD1.txt"))
@@ -145,10 +147,10 @@ Public Class SendReceiveTests
         TestEnv.Reset()
         gvCustApp = "STL"
         goFC.Execute("INSERT INTO MatList (MatNo, MatName, MatType, MatUnit, MatPrice) VALUES ('M01','木耳','A','kg',12.5)")
-        Put("StoreGet/MATORDER.TXT", "001,2026/12/15,木耳,30", "002,2026/12/15,木耳,99", "001,2026/12/15,'香菇',5,1")
+        Put("StoreGet/MATORDER.TXT", "001,2026/12/15,木耳,30", "002,2026/12/15,木耳,99", "001,2026/12/15,'香菇',5,1", "001,2026/12/15,蔥,2")
         Dim loForm As fmAPSendHQ = Open()
         Run(loForm)
-        Assert.Equal("261215-H0:M01:木耳:30:12.5 261215-H01::香菇:5:0", Scalar("SELECT string_agg(MatIONo || ':' || coalesce(MatNo, '') || ':' || MatName || ':' || InQty::int || ':' || MatPrice::float, ' ' ORDER BY RNo) FROM MatIO"))
+        Assert.Equal("261215-H0:M01:木耳:30:12.5 261215-H01::香菇:5:0 261215-H0::蔥:2:0", Scalar("SELECT string_agg(MatIONo || ':' || coalesce(MatNo, '') || ':' || MatName || ':' || InQty::int || ':' || MatPrice::float, ' ' ORDER BY RNo) FROM MatIO"))
         loForm.Close()
     End Sub
 
@@ -183,6 +185,13 @@ Public Class SendReceiveTests
         Assert.Empty(Dialogs.Shown)
         Assert.Equal("0", Scalar("SELECT count(*) FROM Shift"))
         Assert.Equal("", ErrFile())
+
+        ' A line that can't be inserted leaves every table of the file as it was.
+        loForm.chkNoUpdateMenu.Checked = False
+        goFC.Execute("INSERT INTO Shift (ShiftID) VALUES ('Z')")
+        Put("StoreGet/StoreMenu.TXT", "FILEDATE,2026/12/16 10:00:00", "TABLECSV,Shift", "ShiftID", "#C#", "#D#,#晚班#")
+        Run(loForm, "cmdYes")
+        Assert.Equal("Z", Scalar("SELECT string_agg(ShiftID, ' ') FROM Shift"))
         loForm.Close()
     End Sub
 
@@ -192,15 +201,16 @@ Public Class SendReceiveTests
         goFC.Execute("INSERT INTO MenuType (TypeNo, TypeName) VALUES (11,'Old'),(12,'Gone');" &
                      "INSERT INTO MenuItem (TypeNo, ItemNo, ItemName, Price1) VALUES (11,7,'Old',1),(12,1,'GoneItem',1)")
         Put("StoreGet/TC20261215.TXT", "TABLECSV,MENUTYPE", "TypeNo,TypeName,CtrlFlag", "11,#Pizza#,#Y#", "12,*DELETE*,",
-            "TABLECSV,MENUITEM", "TypeNo,ItemNo,ItemName,ItemType,Price1", "11,1,#Supreme#,#A#,300", "11,2,#Hawaii#,#A#,280")
+            "TABLECSV,MENUITEM", "TypeNo,ItemNo,ItemName,ItemType,Price1", "11,1,#Supreme#,#A#,300", "11,2,#Hawaii#,#A#,280",
+            "TABLECSV,MENUTYPE", "TypeNo,TypeName", "13,#Kid's#")
         Dim lsHead As String = "TypeNo,ItemNo,ItemName,ItemType,Price1,Price2,Price3,KPtype,OpenCode,ItemCode,Remark,CtrlFlag,AvailTime"
         Put("StoreGet/PC20261215.TXT", lsHead, "11,1,'Supreme','A',320,0,0,'K','','S01','','',''", "11,1,'Veggie','A',250,0,0,'K','','V01','','',''")
         Put("StoreGet/PC20261215_001.TXT", lsHead, "11,2,'Hawaii','A',290,0,0,'K','','H01','','',''")
         Dim loForm As fmAPSendHQ = Open()
         Run(loForm)
-        Assert.Equal("11:Pizza", Scalar("SELECT string_agg(TypeNo || ':' || TypeName, ' ') FROM MenuType"))
+        Assert.Equal("11:Pizza 13:Kid's", Scalar("SELECT string_agg(TypeNo || ':' || TypeName, ' ' ORDER BY TypeNo) FROM MenuType"))
         Assert.Equal("1:Supreme:320 2:Hawaii:290 3:Veggie:250", Scalar("SELECT string_agg(ItemNo || ':' || ItemName || ':' || Price1::int, ' ' ORDER BY ItemNo) FROM MenuItem"))
-        Assert.True(Shown("已載入類別更新檔") And Shown("異動類別數: 2"))
+        Assert.True(Shown("已載入類別更新檔") And Shown("異動類別數: 3"))
         Assert.True(Shown("已載入變價檔") And Shown("PC20261215_001.TXT"))
         For Each lsName As String In {"TC20261215", "PC20261215", "PC20261215_001"}
             Assert.True(Has(DatDir & "/" & lsName & "_OK.TXT"))
@@ -232,12 +242,12 @@ Public Class SendReceiveTests
     Public Sub StoreSSAndXXFilesAreFetchedOnceLoadedAndRenamed()
         TestEnv.Reset()
         goFC.Execute("INSERT INTO Shift (ShiftID) VALUES ('Z'); INSERT INTO xxCode VALUES ('Pay','1','Old',''),('Pay','2','Keep','')")
-        Put("StoreSS/SS20261215_001.TXT", "TABLECSV,XXCodeType", "CodeType,Dscp", "#Pay#,#付款#", "TABLECSV,Shift", "ShiftID", "#N#")
+        Put("StoreSS/SS20261215_001.TXT", "TABLECSV,XXCodeType", "CodeType,Dscp", "#Pay#,#付款#", "#Tip#,#Chef's#", "TABLECSV,Shift", "ShiftID", "#N#")
         Put("StoreSS/XX20261215_001.TXT", "CodeType,Code,Dscp", "Pay,1,Cash", "Pay,3,Card")
         Put("StoreSS/SS20261215_002.TXT", "TABLECSV,Shift", "ShiftID", "#Y#")
         Dim loForm As fmAPSendHQ = Open()
         Run(loForm)
-        Assert.Equal("Pay:付款", Scalar("SELECT string_agg(CodeType || ':' || Dscp, ' ') FROM XXCodeType"))
+        Assert.Equal("Pay:付款 Tip:Chef's", Scalar("SELECT string_agg(CodeType || ':' || Dscp, ' ' ORDER BY CodeType) FROM XXCodeType"))
         Assert.Equal("N", Scalar("SELECT string_agg(ShiftID, ' ') FROM Shift"))
         Assert.Equal("1:Cash 2:Keep 3:Card", Scalar("SELECT string_agg(Code || ':' || Dscp, ' ' ORDER BY Code) FROM xxCode"))
         Assert.Equal("SS20261215_001.TXT.OK SS20261215_002.TXT XX20261215_001.TXT.OK", String.Join(" ", IO.Directory.GetFiles(FtpRoot & "/StoreSS").Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal)))
@@ -253,6 +263,8 @@ Public Class SendReceiveTests
         TestEnv.Reset()
         Put(DatDir & "/PO20261215_001.txt", "po")
         Put(DatDir & "/PT20261215_001.txt", "pt")
+        Put(DatDir & "/PO20261215_002.txt", "failed")
+        IO.Directory.CreateDirectory(FtpRoot & "/StoreUp/PO20261215_002.txt")   ' the server refuses it
         SaveSetting("AP7", "AP601", "AutoSendPO", "Y")
         SaveSetting("AP7", "AP601", "txtSendDir", "C:\BK35\DAT")
         Dim loForm As fmAPSendHQ = Open()
@@ -262,6 +274,8 @@ Public Class SendReceiveTests
             Assert.True(Has(LogDir() & "/" & lsName))
             Assert.False(Has(DatDir & "/" & lsName))
         Next
+        Assert.True(Has(DatDir & "/PO20261215_002.txt"))
+        Assert.False(Has(LogDir() & "/PO20261215_002.txt"))
         loForm.Close()
     End Sub
 
