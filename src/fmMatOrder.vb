@@ -7,8 +7,9 @@ Partial Public Class fmMatOrder
 
     ''' <summary>
     ''' Replaces the grid with the saved lines of one date and batch. Unit, description and category
-    ''' come from the current MatList row, while price and remark come from the saved order. When
-    ''' nothing is found, only the grid is cleared and the batch shown is left as it was.
+    ''' come from the current MatList row (blank when the material is no longer there), while price
+    ''' and remark come from the saved order. When nothing is found, only the grid and its total are
+    ''' cleared and the batch shown is left as it was.
     ''' </summary>
     Private Sub DispMatOrder(ByVal psOrderDate As String, ByVal psOrderNo As String)
         On Error GoTo L1
@@ -49,17 +50,18 @@ Partial Public Class fmMatOrder
                 lsLine = "" & fgTmp.Rows
                 lsLine = lsLine & vbTab & lsMatNO
                 lsLine = lsLine & vbTab & lsMatName
-                lsLine = lsLine & vbTab & lrsMatList("MatUnit")
+                lsLine = lsLine & vbTab & If(lrsMatList.EOF, "", lrsMatList("MatUnit"))
                 lsLine = lsLine & vbTab & CStr(liQty)
                 lsLine = lsLine & vbTab & lsRemark
-                lsLine = lsLine & vbTab & lrsMatList("Remark")
+                lsLine = lsLine & vbTab & If(lrsMatList.EOF, "", lrsMatList("Remark"))
                 lsLine = lsLine & vbTab & lrsMatOrder("Matprice")
-                lsLine = lsLine & vbTab & lrsMatList("MatType")
+                lsLine = lsLine & vbTab & If(lrsMatList.EOF, "", lrsMatList("MatType"))
                 lsLine = lsLine & vbTab & lrsMatOrder("RNo")
                 fgTmp.AddItem(lsLine)
                 lrsMatOrder.MoveNext()
             Loop
         End If
+        CalcTotal()
 L0:
         On Error Resume Next
         Exit Sub
@@ -403,10 +405,11 @@ L1:
             Else
                 With loCode
                     .CodeType = "MatType"
-                    ' The code is the type's 1-based position in the sorted distinct list, padded
-                    ' to three digits, e.g. the 7th type gets "007". Existing codes are left as
-                    ' they are.
-                    .Code = FormatFS(I, "000")
+                    ' The code is one more than the highest MatType code, padded to three digits,
+                    ' e.g. after "006" the next type gets "007". Existing codes are left as they
+                    ' are.
+                    lrstmp = goFC.Execute("Select max(Code) From xxCode Where CodeType = 'MatType'")
+                    .Code = FormatFS(ValFS(lrstmp(0)) + 1, "000")
                     .Dscp = lsMatType
                     .Remark = ""
                     If Not .AddNew(goFC) Then
@@ -733,10 +736,10 @@ L1:
             mItemButtonList(liSkipItemCount).Text = lrsList("MatName")
             mItemButtonList(liSkipItemCount).Visible = True
             liSkipItemCount = liSkipItemCount + 1
+            lrsList.MoveNext()
             If liSkipItemCount >= liButtonCount Then
                 Exit Do
             End If
-            lrsList.MoveNext()
         Loop
         Do While liSkipItemCount < liButtonCount
             mItemButtonList(liSkipItemCount).Visible = False
@@ -854,6 +857,8 @@ L1:
             If Not uMatOrder.AddNew(goFC) Then
                 lsMsg = _T("MatOrder新增失敗:") & uMatOrder.MatNO & "/" & uMatOrder.MatName
                 WriteAPLog(App.EXEName, "CmdOK", lsMsg)
+            Else
+                goFC.ExecuteParams("Update MatOrder Set MatPrice = @p0 Where RNo = lastval()", 0, fgTmp(I, 7))
             End If
         Next I
         ClearWorkData()
@@ -1124,6 +1129,7 @@ L1:
             lsMsg = _T("品名#進貨#轉入#轉出#損耗;")
             llData = lsMsg
             .AddTable(lsData, "", llData, "", System.Drawing.Color.Yellow, False)
+            llData = ""
             Do While Not lrsTemp.EOF
                 llAmt = False
                 If ValFS("" & lrsTemp("InQty")) <> 0 Then
@@ -1306,6 +1312,7 @@ L1:
             lsWork = Mid(lsWork, 2)
         End If
 
+        If lsWork = "" Then GoTo L0
         lsData = "Select * from PO_I "
         lsData = lsData & " Where OrderType <> '1' "
         If lsWork <> "" Then
@@ -1336,12 +1343,12 @@ L1:
                 fgTmp.AddItem(lnRow)
                 I = fgTmp.Rows - 1
                 fgTmp(I, 8) = lnToru
-                fgTmp(I, 1) = lsItemName
-                fgTmp(I, 7) = lsItemType
-                fgTmp(I, 5) = lnItemAmt
-                fgTmp(I, 3) = lnItemQty
-                fgTmp(I, 4) = lsItemRemark
-                fgTmp(I, 2) = lsRemark
+                fgTmp(I, FGTMP_MatName) = lsItemName
+                fgTmp(I, FGTMP_MatUnit) = lsItemType
+                fgTmp(I, FGTMP_MatPrice) = lnItemAmt
+                fgTmp(I, FGTMP_Qty) = lnItemQty
+                fgTmp(I, FGTMP_Remark) = lsItemRemark
+                fgTmp(I, FGTMP_MatNo) = lsRemark
                 fgTmp(I, 6) = lsRemark2
                 fgTmp(I, FGTMP_RNo) = "PO:" & lnDocNo
 
@@ -1440,7 +1447,7 @@ L1:
         If lrsData.EOF Then
             lsMsg = _T("沒有當日訂貨資料")
             DisplblMsg(lblMsg, lsMsg)
-            WriteText("StoreID,OrderDate, OrderNo, MatName,Qty , Remark", lsTarget)
+            WriteText("StoreID,OrderDate, OrderNo, MatName,Qty , MatNo", lsTarget)
         Else
             If Not lrsData.WriteToCSV(lsTarget) Then
                 lsMsg = _T("分店訂貨資料檔產生失敗!")

@@ -70,7 +70,7 @@ Public Class MatOrderTests
     Public Sub OpenShowsCategoriesFirstItemsAndTheNextDaysBatch()
         TestEnv.Reset()
         Mat("M1,Flour,Dry,KG,30,", "M3,Milk,Cold,L,40,fresh")
-        Orders("2026/12/16,1,M3,Milk,4", "2026/12/16,2,M1,Flour,6", "2026/12/15,1,M1,Flour,9")
+        Orders("2026/12/16,1,M9,Gone,2", "2026/12/16,1,M3,Milk,4", "2026/12/16,2,M1,Flour,6", "2026/12/15,1,M1,Flour,9")
         Using New Dialogs()
             Dim loForm As fmMatOrder = Open()
             Assert.Equal("001=Cold,002=Dry", Scalar("SELECT string_agg(Code || '=' || Dscp, ',' ORDER BY Code) FROM xxCode WHERE CodeType = 'MatType'"))
@@ -82,8 +82,14 @@ Public Class MatOrderTests
             ' Without ShiftMatRpt the batch is 1 and there is no 查詢.
             Assert.Equal("1", loForm.txtOrderNo.Text)
             Assert.False(loForm.cmdQuery.Visible)
-            Assert.Matches("^M3\|Milk\|L\|4\|\|fresh\|\|Cold\|\d+$", Grid(loForm))
+            ' A line whose material left MatList shows without its MatList columns.
+            Assert.Matches("^M9\|Gone\|\|2\|\|\|\|\|\d+\nM3\|Milk\|L\|4\|\|fresh\|\|Cold\|\d+$", Grid(loForm))
             Assert.Empty(Dialogs.Shown)
+            ' A type added later between two others gets the next free code and its button.
+            Mat("M4,Ham,Deli,KG,9,")
+            Dim loForm2 As fmMatOrder = Open()
+            Assert.Equal("Cold,Dry,Deli", Shown(loForm2.pnlDispType))
+            loForm2.Dispose()
             loForm.Dispose()
         End Using
     End Sub
@@ -108,6 +114,10 @@ Public Class MatOrderTests
         ' Items with the Remark X get no button; those without a Remark do.
         Btn(loForm.pnlDispType, 1).PerformClick()
         Assert.Equal("Flour", Shown(loForm.pnlDispItem))
+        Assert.False(loForm.cmdNextPage.Visible)
+        ' Exactly 30 items fill one page with no 下一頁.
+        goFC.Execute("DELETE FROM MatList WHERE MatNo = 'A31'")
+        Btn(loForm.pnlDispType, 0).PerformClick()
         Assert.False(loForm.cmdNextPage.Visible)
         loForm.Dispose()
     End Sub
@@ -160,6 +170,8 @@ Public Class MatOrderTests
         End Using
         Assert.Equal("M1|Flour|KG|12|rush|fine|33|Dry|", Grid(loForm))
         Assert.Equal("總數量:12 ", loForm.lblTotal.Text)
+        loForm.CmdOK.PerformClick()
+        Assert.Equal("33", Scalar("SELECT MatPrice FROM MatOrder"))
         ' A second line of the same item; -1 at 1 removes it, and so does a quantity of text.
         loItem.PerformClick()
         Assert.Equal(3, loForm.fgTmp.Rows)
@@ -288,8 +300,13 @@ Public Class MatOrderTests
         End Using
         RemoveHandler loSelect.VisibleChanged, loPick
         Assert.Equal(3, loSelect.fgList.Rows)
-        Assert.Equal("Cake||2|100|50|1|C|3|PO:P1" & vbLf & "Cookie||1|10|10|1|C|3|PO:P1", Grid(loForm))
+        Assert.Equal("|Cake|C|2|100|1|50|3|PO:P1" & vbLf & "|Cookie|C|1|10|1|10|3|PO:P1", Grid(loForm))
         Assert.Equal(2, Dialogs.Shown.Count)
+        ' With no order picked, confirming imports nothing.
+        Using New Dialogs("cmdOK", "cmdOK")
+            loForm.cmdImportPO.PerformClick()
+        End Using
+        Assert.Equal(3, loForm.fgTmp.Rows)
         loForm.Dispose()
     End Sub
 
@@ -345,7 +362,7 @@ Public Class MatOrderTests
                 loForm.cmdSendHQ.PerformClick()
             End Using
             Assert.Equal("沒有當日訂貨資料", loForm.lblMsg.Text)
-            Assert.Equal({"StoreID,OrderDate, OrderNo, MatName,Qty , Remark"}, IO.File.ReadAllLines(lsSent))
+            Assert.Equal({"StoreID,OrderDate, OrderNo, MatName,Qty , MatNo"}, IO.File.ReadAllLines(lsSent))
             Assert.Equal({"DDMO20261216_001.OK"}, Array.ConvertAll(IO.Directory.GetFiles(AppDat), Function(s) IO.Path.GetFileName(s)))
             loForm.Dispose()
         Finally
