@@ -55,13 +55,14 @@ Public Class MATORDER
     Public MatNo As String = ""
     Public MatName As String = ""
     Public Qty As Object = ""
+    Public MatPrice As Object = ""
     Public Remark As String = ""
 
     ''' <summary>Inserts the row; RNo and UpdDate come from the database.</summary>
     Public Function AddNew(ByVal poCnx As FitsConnection) As Boolean
         On Error GoTo ErrorHandler
-        poCnx.ExecuteParams("INSERT INTO MatOrder (OrderDate, OrderNo, MatNo, MatName, Qty, Remark) VALUES (@p0, @p1, @p2, @p3, @p4, @p5)", 0,
-            OrderDate, OrderNo, MatNo, MatName, Qty, Remark)
+        poCnx.ExecuteParams("INSERT INTO MatOrder (OrderDate, OrderNo, MatNo, MatName, Qty, MatPrice, Remark) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)", 0,
+            OrderDate, OrderNo, MatNo, MatName, Qty, MatPrice, Remark)
         Return True
 ErrorHandler:
         ErrorSave("MATORDER_AddNew", Err.Description)

@@ -854,11 +854,10 @@ L1:
             uMatOrder.MatName = fgTmp(I, 2)
             uMatOrder.Remark = fgTmp(I, 5)
             uMatOrder.Qty = fgTmp(I, 4)
+            uMatOrder.MatPrice = fgTmp(I, FGTMP_MatPrice)
             If Not uMatOrder.AddNew(goFC) Then
                 lsMsg = _T("MatOrder新增失敗:") & uMatOrder.MatNO & "/" & uMatOrder.MatName
                 WriteAPLog(App.EXEName, "CmdOK", lsMsg)
-            Else
-                goFC.ExecuteParams("Update MatOrder Set MatPrice = @p0 Where RNo = lastval()", 0, fgTmp(I, 7))
             End If
         Next I
         ClearWorkData()
