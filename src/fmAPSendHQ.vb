@@ -148,18 +148,18 @@ Partial Public Class fmAPSendHQ
         ' trimming.
         txtDir.Text = lsAPPATH
 
-        Dim lss1 As Object = GetSetting("AP7", "APSendHQ", "txtDir", "")
-        If Trim(lss1) <> "" Then txtDir.Text = lss1
+        Dim lsSavedDir As String = GetSetting("AP7", "APSendHQ", "txtDir", "")
+        If Trim(lsSavedDir) <> "" Then txtDir.Text = lsSavedDir
         Call ListDirDDfiles(txtDir.Text, fgList)
 
 
-        Dim lss2 As Object
+        Dim lsLogDir As String
 
         ' Log files are listed from the LOG folder under the path GetPath returns for txtDir.
-        lss2 = GetPath(txtDir.Text) & "\LOG"
-        lblDDLog.Text = lss2
+        lsLogDir = GetPath(txtDir.Text) & "\LOG"
+        lblDDLog.Text = lsLogDir
         fgDDLog.Rows = 1
-        Call ListDirDDfiles(lss2, fgDDLog)
+        Call ListDirDDfiles(lsLogDir, fgDDLog)
 
         Call getFTPsetting()
 
@@ -265,32 +265,30 @@ ErrorHandler:
     ''' </summary>
     Private Sub ListFileInDir(ByVal psDir As String, ByVal psPattern As String, _
                             ByRef pGrid As C1.Win.C1FlexGrid.C1FlexGrid, Optional ByVal psException As String = "")
-        Dim ldirs As System.IO.DirectoryInfo
-        Dim lFiles As System.IO.FileInfo
-        Dim gGrid As FitsGrid
-        Dim lsFile As String = ""
-        Dim lsTmp As String = ""
+        Dim loDir As System.IO.DirectoryInfo
+        Dim loFile As System.IO.FileInfo
+        Dim loGrid As FitsGrid
 
         On Error GoTo ErrorHandler
         ' With no grid there is nothing to fill, so the call returns without changes.
         If pGrid Is Nothing Then Exit Sub
-        gGrid = New FitsGrid(pGrid)
+        loGrid = New FitsGrid(pGrid)
 
         ' The grid is cut back to its header rows first, so a missing folder leaves an empty list
         ' rather than old entries.
-        gGrid.Rows = gGrid.FixedRows
+        loGrid.Rows = loGrid.FixedRows
 
         If DirExists(psDir) = False Then Exit Sub
 
-        ldirs = New System.IO.DirectoryInfo(psDir)
-        For Each lFiles In ldirs.GetFiles(psPattern)
+        loDir = New System.IO.DirectoryInfo(psDir)
+        For Each loFile In loDir.GetFiles(psPattern)
             If psException <> "" Then
                 ' The match is a case-insensitive substring test anywhere in the file name.
-                If InStr(lFiles.Name, psException, CompareMethod.Text) > 0 Then Continue For
+                If InStr(loFile.Name, psException, CompareMethod.Text) > 0 Then Continue For
             End If
-            gGrid.AddRow(lFiles.Name)
-        Next lFiles
-        gGrid.AutoSize(0, -1)
+            loGrid.AddRow(loFile.Name)
+        Next loFile
+        loGrid.AutoSize(0, -1)
 
 ExitProc:
         Exit Sub
@@ -304,15 +302,13 @@ ErrorHandler:
         End
     End Sub
 
-    Private Sub fmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub fmAPSendHQ_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' When the timer runs, the clock replaces the user ID that initForm put in lblMode.
-        Dim lsTime As String
-        lsTime = Format(Now, "HH:mm:ss")
-        lblMode.Text = lsTime
+        lblMode.Text = Format(Now, "HH:mm:ss")
     End Sub
 
     Private Sub cmdViewLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -326,19 +322,19 @@ ErrorHandler:
     End Sub
 
     Private Sub lblProgID_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblProgID.Click
-        Dim lssource, lsintegrity As String
-        Dim loinfo As System.IO.FileInfo
-        Dim lsdatetime As String
+        Dim lsStartupPath, lsAssemblyFile As String
+        Dim loInfo As System.IO.FileInfo
+        Dim lsDateTime As String
 
         On Error GoTo ErrorHandler
         ' The tooltip shows the creation time of the running program file in the startup folder,
         ' replacing the App.UpdateDate tooltip set at startup.
-        lssource = System.Windows.Forms.Application.StartupPath
-        lsintegrity = System.Reflection.Assembly.GetExecutingAssembly.Location
-        loinfo = My.Computer.FileSystem.GetFileInfo(lssource & "\" & System.IO.Path.GetFileName(lsintegrity))
-        lsdatetime = loinfo.CreationTime
+        lsStartupPath = System.Windows.Forms.Application.StartupPath
+        lsAssemblyFile = System.Reflection.Assembly.GetExecutingAssembly.Location
+        loInfo = My.Computer.FileSystem.GetFileInfo(lsStartupPath & "\" & System.IO.Path.GetFileName(lsAssemblyFile))
+        lsDateTime = loInfo.CreationTime
         Dim toolTip1 As New ToolTip() 'tooltip
-        Call toolTip1.SetToolTip(lblProgID, lsdatetime)
+        Call toolTip1.SetToolTip(lblProgID, lsDateTime)
 ExitProc:
         Exit Sub
 ErrorHandler:
