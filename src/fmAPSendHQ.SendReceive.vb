@@ -25,7 +25,6 @@ Partial Public Class fmAPSendHQ
         Dim vLogDir As String
         Dim vEXEdir As String
         vLogDir = GetPath(vDir) & "\LOG"
-        vLogDir = GetPath(vDir) & "\LOG"
         If DirExists(vLogDir) = False Then vLogDir = ""
         vEXEdir = GetPath(vDir) & "\EXE"
         If DirExists(vEXEdir) = False Then vEXEdir = App.Path
@@ -36,10 +35,10 @@ Partial Public Class fmAPSendHQ
             GoTo endPrc
         End If
         If chkPingFirst.Checked Then
-            Dim vReturn
+            Dim vPingCmd As String
             If System.Text.RegularExpressions.Regex.IsMatch(Trim(txtFtpHostIP.Text), "^[A-Za-z0-9.:\-]+$") Then
-                vReturn = "Ping -n 7 " & txtFtpHostIP.Text
-                ShellAndWait(vReturn)
+                vPingCmd = "Ping -n 7 " & txtFtpHostIP.Text
+                ShellAndWait(vPingCmd)
             End If
         End If
         Dim vDoNotGenDDFile As String
@@ -73,7 +72,6 @@ Partial Public Class fmAPSendHQ
         DisplblMsg(lblMsg, vMsg)
         WriteAPLog(App.EXEName, "FTP", vMsg)
         Dim vI As Integer
-        Dim vOKMsg As String
         vErrMsg = ""
         For vI = 1 To fgList.Rows - 1
             Dim vGridKey As String
@@ -259,25 +257,24 @@ showResult:
         Dim vStoreMenuFile As String
         Dim vStoreOKFile As String
         Dim vStoreMenuFileDate As String = ""
+        Dim vStoreMenuLogFile As String
 
         vStoreMenuFile = vDir & "\StoreMenu.TXT"
         vStoreOKFile = ""
-        vStoreMenuFileDate = ""
 
-        vOKMsg = ""
-        vOKMsg = vDir & "\..\LOG\StoreMenu.TXT"
+        vStoreMenuLogFile = vDir & "\..\LOG\StoreMenu.TXT"
         If FileExists(vStoreMenuFile) Then
             On Error Resume Next
-            Kill(vOKMsg)
+            Kill(vStoreMenuLogFile)
             On Error GoTo errPrc
 
             If chkNoUpdateMenu.Checked Then
                 WriteAPLog("BKSendBHQ", "FTP", _T("StoreMenu更新: ") & _T("chkNoUpdateMenu不更新"))
-                IO.File.Move(vStoreMenuFile, vOKMsg)
+                IO.File.Move(vStoreMenuFile, vStoreMenuLogFile)
             Else
                 If CanUpdateData(vStoreMenuFile, vStoreMenuFileDate) = False Then
                     WriteAPLog("BKSendBHQ", "FTP", _T("StoreMenu更新: ") & _T("同時間檔案已更新"))
-                    IO.File.Move(vStoreMenuFile, vOKMsg)
+                    IO.File.Move(vStoreMenuFile, vStoreMenuLogFile)
                 Else
                     '*** Load StoreMenu file
                     vMsg = _T("找到更新Menu檔(StoreMenu.txt)") & vbCrLf
@@ -311,8 +308,6 @@ showResult:
         Dim vStoreTCOKfile As String
         Dim vProcResult As String
 
-        vStoreTCfile = ""
-        vStoreTCOKfile = ""
         vProcResult = ""
         vStoreTCfile = vDir & "\TC" & FormatFS(gOPDate, "YYYYMMDD") & ".TXT"
         If FileExists(vStoreTCfile) Then
@@ -373,30 +368,31 @@ showResult:
         End If
 
         Dim vStoreCustfile As String
-        Dim vStoreMenuLogDate As String
+        Dim vCustLogDate As String
+        Dim vCustFileDate As String
         Dim vProcCnt As Integer
         vStoreCustfile = vDir & "\Cust.TXT"
-        vStoreMenuLogDate = GetSetting("BK35", App.EXEName, "CustFileDate")
+        vCustLogDate = GetSetting("BK35", App.EXEName, "CustFileDate")
         vProcCnt = 0
         If chkAutoUpdateCust.Checked = True Then
             Dim vErrCnt As Integer = 0
             If FileExists(vStoreCustfile) Then
-                vStoreMenuFileDate = FormatFS(FileDateTime(vStoreCustfile), "YYYY/MM/DD HH:mm:SS")
-                If vStoreMenuFileDate <= vStoreMenuLogDate Then
+                vCustFileDate = FormatFS(FileDateTime(vStoreCustfile), "YYYY/MM/DD HH:mm:SS")
+                If vCustFileDate <= vCustLogDate Then
                 Else
                     vMsg = _T("找到更新客戶檔(Cust.txt)") & vbCrLf
                     vMsg = vMsg & _T("進行更新作業") & vbCrLf
-                    vMsg = vMsg & _T("檔案日期") & ": " & vStoreMenuFileDate
+                    vMsg = vMsg & _T("檔案日期") & ": " & vCustFileDate
                     frmMsg.ShowMsg(vMsg)
                     vMsg = _T(" 開始清除客戶主檔, 請勿執行其他作業!!")
                     DisplblMsg(lblMsg, vMsg)
                     DoEvents()
 
-                    Dim vnError As Integer = 0
+                    Dim vDelCnt As Integer = 0
                     goFC.BeginTrans()
                     vSQL = "DELETE FROM Cust "
-                    goFC.Execute(vSQL, vnError)
-                    vMsg = _T(" 客戶主檔清除, 資料筆數: ") & CStr(vnError)
+                    goFC.Execute(vSQL, vDelCnt)
+                    vMsg = _T(" 客戶主檔清除, 資料筆數: ") & CStr(vDelCnt)
                     DisplblMsg(lblMsg, vMsg)
 
                     If LoadText2DB(vStoreCustfile, "CUST", gCnt, vProcCnt, vErrCnt) = True Then
@@ -409,7 +405,7 @@ showResult:
                             WriteAPLog(App.EXEName, "Cust", vMsg)
                         End If
                         DisplblMsg(lblMsg, vMsg)
-                        SaveSetting("BK35", App.EXEName, "CustFileDate", vStoreMenuFileDate)
+                        SaveSetting("BK35", App.EXEName, "CustFileDate", vCustFileDate)
                     Else
                         goFC.RollbackTrans()
                         vMsg = _T(" 客戶主檔載入失敗, 處理資料筆數: ") & vProcCnt
@@ -421,7 +417,6 @@ showResult:
         Else
         End If
         Dim vStoreSSfile As String = ""
-        Dim vStoreSSokFile As String = ""
         vGetFiles.Clear()
         vFTP.ChDir("/StoreSS")
         If vFTP.GetRenameFile(vDir, "SS*" & gStoreID & ".txt", vGetFiles, vErrMsg) = True Then
@@ -466,7 +461,6 @@ showResult:
             WriteAPLog("APSendHQ", _T("SS檔處理"), vMsg)
         End If
         Dim vStoreXXfile As String = ""
-        Dim vStoreXXokfile As String = ""
         vGetFiles.Clear()
         vFTP.ChDir("/StoreSS")
         If vFTP.GetRenameFile(vDir, "XX*" & gStoreID & ".txt", vGetFiles, vErrMsg) = True Then
@@ -510,8 +504,7 @@ showResult:
             vMsg = _T("檔案搬移: ") & vStoreOKFile
             WriteLog(_T("XX檔處理") & vMsg)
         End If
-        vStoreOKFile = GetSetting("AP7", "AP601", "AutoSendPO")
-        If vStoreOKFile = "Y" Then
+        If GetSetting("AP7", "AP601", "AutoSendPO") = "Y" Then
             Dim vSendDir As String
             vSendDir = GetSetting("AP7", "AP601", "txtSendDir", App.Path & "\..\DAT")
             Call SendPOFile(vSendDir)
