@@ -11,7 +11,7 @@ Partial Public Class fmAPSendHQ
     '------------------------------------------------------
     Private Sub SendPOFile(ByVal psPODir As String)
         On Error GoTo ErrorHandler
-        Dim lsMsg As String = "", lsTmp As String = ""
+        Dim lsMsg As String = ""
         Dim loFtp As FitsFTP
         Dim loFileList As List(Of String)
         Dim lsUploadFile As String
@@ -20,10 +20,10 @@ Partial Public Class fmAPSendHQ
         Dim lsPOFile As String
         Dim lsFTPHostIP As String, lsFtpUserName As String
         Dim lsFtpUserPasswd As String
-        Dim lsDir As String = "", lsPutLogFile As String
+        Dim lsDir As String = ""
         Dim lsFtpDirUpload As String
         Dim lsPassiveMode As String
-        Dim Zi As Integer
+        Dim liI As Integer
 
 
         lsDir = psPODir
@@ -51,11 +51,10 @@ Partial Public Class fmAPSendHQ
         For Each loFileInfo In loDirInfo.GetFiles("PT*.txt")
             loFileList.Add(loFileInfo.Name)
         Next
-        lsPutLogFile = "BKSENDBHQ"
-        lsFTPHostIP = GetSetting(lsPutLogFile, "FTP", "FtpHostIP", "")
-        lsFtpUserName = GetSetting(lsPutLogFile, "FTP", "FtpUserName", "")
-        lsFtpUserPasswd = GetSetting(lsPutLogFile, "FTP", "FtpPassword", "")
-        lsFtpDirUpload = GetSetting(lsPutLogFile, "FTP", "SendDir", "")
+        lsFTPHostIP = GetSetting("BKSENDBHQ", "FTP", "FtpHostIP", "")
+        lsFtpUserName = GetSetting("BKSENDBHQ", "FTP", "FtpUserName", "")
+        lsFtpUserPasswd = GetSetting("BKSENDBHQ", "FTP", "FtpPassword", "")
+        lsFtpDirUpload = GetSetting("BKSENDBHQ", "FTP", "SendDir", "")
         lsPassiveMode = GetSetting("BK3", "BKSendBHQ", "chkPassiveMode", "")
 
         If lsFTPHostIP = "" Then
@@ -90,8 +89,8 @@ Partial Public Class fmAPSendHQ
             WriteLog(lsMsg)
             lvLogDir = App.Path
         End If
-        For Zi = 0 To loFileList.Count - 1
-            lsPOFile = loFileList.Item(Zi)
+        For liI = 0 To loFileList.Count - 1
+            lsPOFile = loFileList.Item(liI)
             lsUploadFile = AddBackslash(lsDir, "\") & lsPOFile
             lsLogFile = AddBackslash(lvLogDir, "\") & lsPOFile
             If loFtp.PutFile(lsDir & "\" & lsPOFile, lsPOFile, lsMsg) = False Then
@@ -127,7 +126,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim lsMsg As String = "", lsFileNameNoExt As String = ""
-        Dim liSuccess As Integer, liFailure As Integer, ZP As Integer
+        Dim liSuccess As Integer, liFailure As Integer, liI As Integer
         Dim lsFileName As String
 
         lsMsg = _T("確定要進行MENU更新嗎?", "")
@@ -135,9 +134,9 @@ ErrorHandler:
             GoTo L1
         End If
 
-        For ZP = 1 To fgGetList.Rows - 1
-            lsFileName = txtDir.Text & "\" & fgGetList(ZP, 0)
-            lsFileNameNoExt = GetFileNameNoExt(fgGetList(ZP, 0))
+        For liI = 1 To fgGetList.Rows - 1
+            lsFileName = txtDir.Text & "\" & fgGetList(liI, 0)
+            lsFileNameNoExt = GetFileNameNoExt(fgGetList(liI, 0))
             liSuccess = 0 : liFailure = 0
             If FileExists(lsFileName) Then
                 Select Case lsFileNameNoExt
@@ -189,11 +188,11 @@ ErrorHandler:
         Dim loPO_H As PO_H
         Dim loPO_I As PO_I
 
-        Dim lsMsg As String = "", lsTmp As String = ""
+        Dim lsMsg As String = ""
         Dim lsHostIP As String, lsShipTerm As String
         Dim lsDate As String, lsDateY As String
         Dim liCnt As Integer
-        Dim lsCnt As String
+        Dim lsOrderList As String
 
 
         lsHostIP = Trim(GetSetting("BKSendBHQ", "FTP", "FtpHostIP", ""))
@@ -206,8 +205,6 @@ ErrorHandler:
             frmMsg.ShowMsg(lsMsg, "", False)
             GoTo L0
         End If
-
-        lsShipTerm = ""
 
         lsShipTerm = ""
 
@@ -244,10 +241,10 @@ ErrorHandler:
         End If
 
         liCnt = 0
-        lsCnt = ""
+        lsOrderList = ""
         Do While Not loRs.EOF
             loPO_H = New PO_H(loRs)
-            lsCnt = lsCnt & loPO_H.OrderNo & vbCrLf
+            lsOrderList = lsOrderList & loPO_H.OrderNo & vbCrLf
             vSQL = "Select OrderNo From PO_H Where OrderNo = " & QuotStr(loPO_H.OrderNo, False)
             loRs2 = FitsDB.goFC.Execute(vSQL, 0)
             If Not loRs2.EOF Then
@@ -289,14 +286,13 @@ ErrorHandler:
 
         lsMsg = _T("接收訂單張數", "") & ":" & liCnt
         If liCnt > 0 Then
-            lsMsg = lsMsg & vbCrLf & lsCnt
+            lsMsg = lsMsg & vbCrLf & lsOrderList
             frmMsg.ShowMsg(lsMsg, "", False)
         End If
 
 
         lsDateY = Microsoft.VisualBasic.Strings.Format(DateAdd("d", -1, Now), "yyyy/MM/dd")
-        vSQL = ""
-        vSQL = vSQL & "Select  orderno  from po_h "
+        vSQL = "Select  orderno  from po_h "
         vSQL = vSQL & " where ( shipdate = " & QuotDate(lsDate, "")
         vSQL = vSQL & "    or shipdate = " & QuotDate(lsDateY, "") & " ) "
         vSQL = vSQL & " and Status = " & QuotStr(_T("已出貨", ""), False)
