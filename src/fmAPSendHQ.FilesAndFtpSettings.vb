@@ -1,5 +1,4 @@
 Imports System.IO
-Imports adodb
 Partial Public Class fmAPSendHQ
     Inherits System.Windows.Forms.Form
 
@@ -14,22 +13,19 @@ Partial Public Class fmAPSendHQ
     Function LoadStoreMenu(ByVal pvFileName As String) As Boolean
         On Error GoTo ErrorHandler
         Dim aryString, vFieldList As Object, cRecord As Object, vFileDate As Object
-        Dim vExecStatus As Object, j, st, n As Object
         Dim vFieldValue As Object, vTableCsv As Object
         Dim reader As StreamReader
-        Dim lok, i
+        Dim i
 
         LoadStoreMenu = False
         If Not FileExists(pvFileName) Then Exit Function
 
-        vExecStatus = False
         reader = New StreamReader(pvFileName, System.Text.Encoding.Default)
         ' The whole file loads, or nothing of it: a failure undoes every table it emptied.
         goFC.BeginTrans()
-        n = 0
         Do While Not reader.EndOfStream
 
-            cRecord = reader.ReadLine() : n = n + 1
+            cRecord = reader.ReadLine()
 
             If LeftFS(cRecord, 8) = "FILEDATE" Then
 
@@ -41,11 +37,10 @@ Partial Public Class fmAPSendHQ
 
                     If 1 = 1 Then '論是New table or Existing, Truncate to Zero
                         'SET TO ZERO
-                        j = 0 : lok = False
                         vSQL = "Delete from " & QuotName(vTableCsv) : goFC.Execute(vSQL, 0)
 
                         '123,PizzaCategory1
-                        cRecord = reader.ReadLine() : n = n + 1
+                        cRecord = reader.ReadLine()
                         If Len(cRecord) < 1 Then Exit Do
 
                         '依FieldList 組 csv
@@ -59,7 +54,7 @@ Partial Public Class fmAPSendHQ
                         Next
 
                         '下一道 起INSERT
-                        cRecord = reader.ReadLine() : n = n + 1
+                        cRecord = reader.ReadLine()
                     End If
 
                 End If
@@ -77,8 +72,6 @@ Partial Public Class fmAPSendHQ
                     End If
                 Next
 
-                j = j + 1
-
                 vSQL = "INSERT INTO " & QuotName(vTableCsv)
                 vSQL = vSQL & " ( " & vFieldList & " ) " 'PizzaCategoryID 自動
                 vSQL = vSQL & " Values ( " & vFieldValue & " ) "
@@ -87,7 +80,6 @@ Partial Public Class fmAPSendHQ
         Loop
         goFC.CommitTrans()
         WriteAPLog(App.EXEName, "StoreMenu", _T("載入分店共用資料檔OK", ""), Nothing)
-        vExecStatus = True
         LoadStoreMenu = True
 ExitHere:
         On Error Resume Next
@@ -102,7 +94,7 @@ ErrorHandler:
 
     Private Sub cmdAddFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddFile.Click
         On Error GoTo ErrorHandler
-        Dim vAns As String, vMsg As String, vItem
+        Dim vItem
 
         With OpenFileDialog1
             .Filter = _T("txt檔案(*.txt)|*.txt|All Files (*.*)|*.*", "")
@@ -127,7 +119,7 @@ ErrorHandler:
 
     Private Sub cmdSelectFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSelectFile.Click
         On Error GoTo ErrorHandler
-        Dim vAns As String, vMsg As String, vDir
+        Dim vDir
 
         If FolderBrowserDialog1.ShowDialog <> Windows.Forms.DialogResult.Cancel Then
             txtDir.Text = FolderBrowserDialog1.SelectedPath
@@ -154,18 +146,17 @@ ErrorHandler:
 
     Private Sub ListDirDDfiles(ByVal pvDir As String, ByVal pFG As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
         On Error GoTo ErrorHandler
-        Dim di As System.IO.DirectoryInfo
-        Dim diar1() As IO.FileInfo, dra As IO.FileInfo
-        Dim diar2() As IO.FileInfo, dra2 As IO.FileInfo
-        Dim diar3() As IO.FileInfo, dra3 As IO.FileInfo
-        Dim diar4() As IO.FileInfo, dra4 As IO.FileInfo
-        Dim diar5() As IO.FileInfo, dra5 As IO.FileInfo
-        Dim diar6() As IO.FileInfo, dra6 As IO.FileInfo
-        Dim diar7() As IO.FileInfo, dra7 As IO.FileInfo
-        Dim diar8() As IO.FileInfo, dra8 As IO.FileInfo
-        Dim diar9() As IO.FileInfo, dra9 As IO.FileInfo
-        Dim diar10() As IO.FileInfo, dra10 As IO.FileInfo
-        Dim diar11() As IO.FileInfo, dra11 As IO.FileInfo
+        Dim loDir As System.IO.DirectoryInfo
+        Dim laDDFiles() As IO.FileInfo, loDDFile As IO.FileInfo
+        Dim laPLFiles() As IO.FileInfo, loPLFile As IO.FileInfo
+        Dim laLLFiles() As IO.FileInfo, loLLFile As IO.FileInfo
+        Dim laPOFiles() As IO.FileInfo, loPOFile As IO.FileInfo
+        Dim laPTFiles() As IO.FileInfo, loPTFile As IO.FileInfo
+        Dim laORDFiles() As IO.FileInfo, loORDFile As IO.FileInfo
+        Dim laPAYFiles() As IO.FileInfo, loPAYFile As IO.FileInfo
+        Dim laINVFiles() As IO.FileInfo, loINVFile As IO.FileInfo
+        Dim laCHKFiles() As IO.FileInfo, loCHKFile As IO.FileInfo
+        Dim laSOFiles() As IO.FileInfo, loSOFile As IO.FileInfo
         Dim vItem, vMsg As String
         Dim vBKSendPL As String, vBKSendLL As String
 
@@ -173,114 +164,114 @@ ErrorHandler:
         If Not DirExists(pvDir) Then Exit Sub
 
         vMsg = ""
-        di = New System.IO.DirectoryInfo(pvDir)
-        diar1 = di.GetFiles("DD*.txt")
+        loDir = New System.IO.DirectoryInfo(pvDir)
+        laDDFiles = loDir.GetFiles("DD*.txt")
 
-        For Each dra In diar1
+        For Each loDDFile In laDDFiles
             vItem = ""
-            vItem = vItem & dra.Name & vbTab
+            vItem = vItem & loDDFile.Name & vbTab
             vItem = vItem & ""
             pFG.AddItem(vItem)
-            pFG.RowData(pFG.Rows - 1) = dra.FullName '放 fullpath
-        Next dra
+            pFG.RowData(pFG.Rows - 1) = loDDFile.FullName '放 fullpath
+        Next loDDFile
 
         If Not GetParamValue("BKSendPL", vBKSendPL, Nothing) Then vBKSendPL = "N" Else vBKSendPL = UCase(vBKSendPL)
         If vBKSendPL = "Y" Then
             '2013.03.25 PL檔
-            diar2 = di.GetFiles("PL*.txt")
-            For Each dra2 In diar2
+            laPLFiles = loDir.GetFiles("PL*.txt")
+            For Each loPLFile In laPLFiles
                 vItem = ""
-                vItem = vItem & dra2.Name & vbTab
+                vItem = vItem & loPLFile.Name & vbTab
                 vItem = vItem & ""
                 pFG.AddItem(vItem)
-                pFG.RowData(pFG.Rows - 1) = dra2.FullName '放 fullpath
-            Next dra2
+                pFG.RowData(pFG.Rows - 1) = loPLFile.FullName '放 fullpath
+            Next loPLFile
         End If
 
         If Not GetParamValue("BKSendLL", vBKSendLL, Nothing) Then vBKSendLL = "N" Else vBKSendLL = UCase(vBKSendLL)
         If vBKSendLL = "Y" Then
             '2013.03.25 LL檔
-            diar3 = di.GetFiles("LL*.txt")
-            For Each dra3 In diar3
+            laLLFiles = loDir.GetFiles("LL*.txt")
+            For Each loLLFile In laLLFiles
                 vItem = ""
-                vItem = vItem & dra3.Name & vbTab
+                vItem = vItem & loLLFile.Name & vbTab
                 vItem = vItem & ""
                 pFG.AddItem(vItem)
-                pFG.RowData(pFG.Rows - 1) = dra3.FullName '放 fullpath
-            Next dra3
+                pFG.RowData(pFG.Rows - 1) = loLLFile.FullName '放 fullpath
+            Next loLLFile
         End If
 
         If msModPO = "Y" Then
             '2013.04.05 PO檔
-            diar4 = di.GetFiles("PO*.txt")
-            For Each dra4 In diar4
+            laPOFiles = loDir.GetFiles("PO*.txt")
+            For Each loPOFile In laPOFiles
                 vItem = ""
-                vItem = vItem & dra4.Name & vbTab
+                vItem = vItem & loPOFile.Name & vbTab
                 vItem = vItem & ""
                 pFG.AddItem(vItem)
-                pFG.RowData(pFG.Rows - 1) = dra4.FullName '放 fullpath
-            Next dra4
+                pFG.RowData(pFG.Rows - 1) = loPOFile.FullName '放 fullpath
+            Next loPOFile
 
             '2013.04.05 PT檔
-            diar5 = di.GetFiles("PT*.txt")
-            For Each dra5 In diar5
+            laPTFiles = loDir.GetFiles("PT*.txt")
+            For Each loPTFile In laPTFiles
                 vItem = ""
-                vItem = vItem & dra5.Name & vbTab
+                vItem = vItem & loPTFile.Name & vbTab
                 vItem = vItem & ""
                 pFG.AddItem(vItem)
-                pFG.RowData(pFG.Rows - 1) = dra5.FullName '放 fullpath
-            Next dra5
+                pFG.RowData(pFG.Rows - 1) = loPTFile.FullName '放 fullpath
+            Next loPTFile
         End If
 
         '2013.03.21 ORD檔
-        diar6 = di.GetFiles("ORD*.txt")
-        For Each dra6 In diar6
+        laORDFiles = loDir.GetFiles("ORD*.txt")
+        For Each loORDFile In laORDFiles
             vItem = ""
-            vItem = vItem & dra6.Name & vbTab
+            vItem = vItem & loORDFile.Name & vbTab
             vItem = vItem & ""
             pFG.AddItem(vItem)
-            pFG.RowData(pFG.Rows - 1) = dra6.FullName '放 fullpath
-        Next dra6
+            pFG.RowData(pFG.Rows - 1) = loORDFile.FullName '放 fullpath
+        Next loORDFile
 
         '2013.03.15 PAY檔 
-        diar7 = di.GetFiles("PAY*.txt")
-        For Each dra7 In diar7
+        laPAYFiles = loDir.GetFiles("PAY*.txt")
+        For Each loPAYFile In laPAYFiles
             vItem = ""
-            vItem = vItem & dra7.Name & vbTab
+            vItem = vItem & loPAYFile.Name & vbTab
             vItem = vItem & ""
             pFG.AddItem(vItem)
-            pFG.RowData(pFG.Rows - 1) = dra7.FullName '放 fullpath
-        Next dra7
+            pFG.RowData(pFG.Rows - 1) = loPAYFile.FullName '放 fullpath
+        Next loPAYFile
 
         '2013.03.25 INV檔
-        diar8 = di.GetFiles("INV*.txt")
-        For Each dra8 In diar8
+        laINVFiles = loDir.GetFiles("INV*.txt")
+        For Each loINVFile In laINVFiles
             vItem = ""
-            vItem = vItem & dra8.Name & vbTab
+            vItem = vItem & loINVFile.Name & vbTab
             vItem = vItem & ""
             pFG.AddItem(vItem)
-            pFG.RowData(pFG.Rows - 1) = dra8.FullName '放 fullpath
-        Next dra8
+            pFG.RowData(pFG.Rows - 1) = loINVFile.FullName '放 fullpath
+        Next loINVFile
 
         '2013.03.06 CHK檔
-        diar9 = di.GetFiles("CHK*.txt")
-        For Each dra9 In diar9
+        laCHKFiles = loDir.GetFiles("CHK*.txt")
+        For Each loCHKFile In laCHKFiles
             vItem = ""
-            vItem = vItem & dra9.Name & vbTab
+            vItem = vItem & loCHKFile.Name & vbTab
             vItem = vItem & ""
             pFG.AddItem(vItem)
-            pFG.RowData(pFG.Rows - 1) = dra9.FullName '放 fullpath
-        Next dra9
+            pFG.RowData(pFG.Rows - 1) = loCHKFile.FullName '放 fullpath
+        Next loCHKFile
 
         '2013.04.17 SO 檔
-        diar11 = di.GetFiles("SO*.txt")
-        For Each dra11 In diar11
+        laSOFiles = loDir.GetFiles("SO*.txt")
+        For Each loSOFile In laSOFiles
             vItem = ""
-            vItem = vItem & dra11.Name & vbTab
+            vItem = vItem & loSOFile.Name & vbTab
             vItem = vItem & ""
             pFG.AddItem(vItem)
-            pFG.RowData(pFG.Rows - 1) = dra11.FullName '放 fullpath
-        Next dra11
+            pFG.RowData(pFG.Rows - 1) = loSOFile.FullName '放 fullpath
+        Next loSOFile
 
 ExitHere:
         On Error Resume Next
@@ -292,7 +283,7 @@ ErrorHandler:
 
     Private Sub cmdSetFTP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSetFTP.Click
         On Error GoTo ErrorHandler
-        Dim vAns As String, vMsg As String
+        Dim vMsg As String
 
         SaveSetting("BKSendBHQ", "FTP", "FtpHostIP", Trim(txtFtpHostIP.Text))
         SaveSetting("BKSendBHQ", "FTP", "FtpUserName", Trim(txtFtpUserName.Text))
@@ -300,7 +291,7 @@ ErrorHandler:
         SaveSetting("BKSendBHQ", "FTP", "SendDir", Trim(txtSendDir.Text))
         SaveSetting("BKSendBHQ", "FTP", "GetDir", Trim(txtGetDir.Text))
         SaveSetting("BKSendBHQ", "FTP", "FtpPort", Trim(txtFtpPort.Text))
-        vAns = _T("寫入完成", "") : DisplblMsg(lblMsg, vAns, 0)
+        vMsg = _T("寫入完成", "") : DisplblMsg(lblMsg, vMsg, 0)
 
         getFTPsetting()
 
@@ -337,7 +328,7 @@ ErrorHandler:
 
     Private Sub cmdFtpPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFtpPort.Click
         On Error GoTo ErrorHandler
-        Dim vAns As String, vMsg As String, vKey As String
+        Dim vMsg As String, vKey As String
 
         vKey = ""
         If frmNumKey.ShowInput(vKey, _T("請輸入FTP連接埠號", ""), "") = False Then
