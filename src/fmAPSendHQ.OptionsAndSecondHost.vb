@@ -1,5 +1,4 @@
 Imports C1.Win.C1FlexGrid.Classic
-Imports ADODB
 
 Partial Public Class fmAPSendHQ
     Inherits System.Windows.Forms.Form
@@ -76,7 +75,6 @@ Partial Public Class fmAPSendHQ
         On Error GoTo ERR_PROC
         Dim vCmd As String
         Dim vMsg As String = ""
-        Dim vErr As String = ""
         If txtFtpHostIP.Text = "" Then
             vMsg = _T("請先設定FTP主機IP", "")
             DisplblMsg(lblMsg, vMsg, 0)
@@ -115,10 +113,7 @@ ERR_PROC:
     Private Sub cmdPingTest_Click(sender As Object, e As EventArgs) Handles cmdPingTest.Click
         '------------------------------------------------------------------
         On Error GoTo ERR_PROC
-        Dim I As Integer
         Dim vCmd As String
-        Dim vMsg As String = ""
-        Dim vErr As String = ""
         ' -n 20 sends twenty echo requests. ShellAndWait blocks until ping ends.
         vCmd = "Ping -n 20 192.168.1.1"
         ShellAndWait(vCmd, 1, 0)
@@ -146,10 +141,7 @@ ERR_PROC:
     Private Sub cmdPingHostIP_Click(sender As Object, e As EventArgs) Handles cmdPingHostIP.Click
         '-----------------------------------------------------------------------
         On Error GoTo ERR_PROC
-        Dim I As Integer
         Dim vCmd As String
-        Dim vMsg As String = ""
-        Dim vErr As String = ""
         ' Only letters, digits, dots, colons and hyphens are allowed, so the text cannot add other
         ' arguments to the ping command line. Text with any other character, such as a space, is
         ' refused without a message, while empty text passes.
@@ -281,9 +273,7 @@ ERR_PROC:
     Private Sub lblDate_DoubleClick(sender As Object, e As EventArgs) Handles lblDate.DoubleClick
         '------------------------------------------------------------
         On Error GoTo ERR_PROC
-        Dim vFldNames, vFldValues As String
         Dim vMsg As String = ""
-        Dim vErr As String = ""
 
         ' Double-clicking the date label opens the log file, or reports its path when the file is
         ' missing.
@@ -307,9 +297,7 @@ ERR_PROC:
     Private Sub lblMode_DoubleClick(sender As Object, e As EventArgs) Handles lblMode.DoubleClick
         '------------------------------------------------------------
         On Error GoTo ERR_PROC
-        Dim vFldNames, vFldValues As String
         Dim vMsg As String = ""
-        Dim vErr As String = ""
 
         ' Double-clicking the mode label opens the error file, or reports its path when the file
         ' is missing.
@@ -343,19 +331,14 @@ ERR_PROC:
         Dim vMsg As String
         Dim rs As FitsRS
         Dim I As Integer
-        Dim vIODate, vIONo As String
+        Dim vIONo As String
         Dim vFile As System.IO.StreamReader
         Dim vBuf As String
-        Dim vSep As String
         Dim vAry() As String
-        Dim MatNo, isHold As String
+        Dim isHold As String
         Dim OpDate, vMat As String
-        Dim vMats As String
         Dim oMatIO As MATIO
         Const vSepChar As String = ","
-        Dim vOK As Boolean
-        Dim vJunk As String = ""
-        Dim myRow As Integer = 0
         vFile = New System.IO.StreamReader(pvFileName, System.Text.Encoding.Default)
         ' 初始化
         fgTmp.Rows = 0 : fgTmp.Cols = 5
@@ -365,7 +348,6 @@ ERR_PROC:
         ' 減少資料設定錯誤
         oMatIO = New MATIO
 
-        vOK = True
         ' All lines are parsed into fgTmp before any database call. A line with fewer than four
         ' fields raises an index error that jumps to ERR_PROC, so a bad line stops the import
         ' before anything is written. Fields are split on every comma and may not contain one.
@@ -395,12 +377,10 @@ ERR_PROC:
         ' 查詢原料是否存在
         ' --> 木耳	30  12.7    本店    0827-H0
         For I = 0 To fgTmp.Rows - 1
-            '=== Fix Start ===
             ' BK3的資料待處理的有同一份單不同原料所以單號無法判斷
             vMat = fgTmp(I, 0)
             OpDate = fgTmp(I, 2)
             vIONo = fgTmp(I, 3)
-            '=== Fix End ===
             vSQL = "Select * From MatList "
             vSQL = vSQL & " Where MatName = " & QuotStr(vMat, False)
             rs = goFC.Execute(vSQL, 0)
@@ -470,19 +450,18 @@ ERR_PROC:
         '-------------------------------------------------------------------------------
         On Error GoTo ERR_PROC
         Dim vMsg As String = ""
-        Dim vErr As String = ""
-        Dim vPWD As String = ""
-        If frmNumKey.ShowInput(vPWD, _T("請輸入FTP連接埠號", ""), "") = False Then
+        Dim vPort As String = ""
+        If frmNumKey.ShowInput(vPort, _T("請輸入FTP連接埠號", ""), "") = False Then
             Exit Sub
         End If
         ' Only a dot is rejected. An empty entry is accepted and saved, and the send then uses
         ' port 21.
-        If vPWD <> "" AndAlso InStr(1, vPWD, ".") <> 0 Then
+        If vPort <> "" AndAlso InStr(1, vPort, ".") <> 0 Then
             vMsg = _T("連接埠不可有非數字的字元", "")
             frmMsg.ShowMsg(vMsg, "", False)
             Exit Sub
         End If
-        txtFtpPort2.Text = vPWD
+        txtFtpPort2.Text = vPort
         ' Saved at once, so the port survives without pressing the FTP settings button.
         SaveSetting("BKSendBHQ", "FTP", "FtpPort2", Trim(txtFtpPort2.Text))
 
@@ -503,21 +482,21 @@ ERR_PROC:
         Dim vSendDir As String
         Dim oFTP As FitsFTP
         Dim vErr As String
-        Dim vMsg, vRemoved, vChkoutFile As String
-        Dim vIniPath
+        Dim vMsg As String
+        Dim vLogDir As String
         Dim I As Integer
         Dim vLine As String
-        Dim vFileName, vPath As String
+        Dim vFileName As String
         Cursor = Cursors.WaitCursor
         cmdSendHost2.Visible = False
-        vIniPath = lblDDLog.Text
-        If vIniPath = "" Then
+        vLogDir = lblDDLog.Text
+        If vLogDir = "" Then
             vMsg = "傳送目錄錯誤"
             DisplblMsg(lblMsg, vMsg, 0)
             ' Every exit after the button is hidden goes through EXIT_PROC, which shows the button
             ' again and restores the cursor. An early Exit Sub here would leave the button hidden.
             GoTo EXIT_PROC
-        ElseIf DirExists(vIniPath) = False Then
+        ElseIf DirExists(vLogDir) = False Then
             vMsg = "傳送目錄不存在"
             DisplblMsg(lblMsg, vMsg, 0)
             GoTo EXIT_PROC
@@ -534,11 +513,9 @@ ERR_PROC:
             GoTo EXIT_PROC
 
         End If
-        vChkoutFile = ""
         vIP2 = txtHostIP2.Text
         vUserName = GetSetting("BKSendBHQ", "FTP", "FtpUserName", "")
         vPWD = GetSetting("BKSendBHQ", "FTP", "FtpPassword", "")
-        vPath = vIniPath
         ' The passive flag is the raw "Y"/"N" string saved by chkPassiveMode under BK3\BKSendBHQ,
         ' or "" if that box was never toggled. The FTP host, port and login values live under
         ' BKSendBHQ\FTP instead.
@@ -573,13 +550,11 @@ ERR_PROC:
         For I = 1 To fgDDLog.Rows - 1
             vLine = fgDDLog(I, 0)
             vFileName = ""
-            vPath = ""
             If InStr(1, vLine, ":") > 0 Then
                 vFileName = vLine
                 vLine = GetFileName(vLine)
-                vPath = ""
             Else
-                vFileName = vIniPath & "\" & vLine
+                vFileName = vLogDir & "\" & vLine
             End If
             If FileExists(vFileName) = False Then
                 vErr = _T("檔案不存在", "")
