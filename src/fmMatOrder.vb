@@ -1,5 +1,4 @@
 Imports C1.Win.C1FlexGrid.Classic
-Imports ADODB
 Imports VSPrinter8Lib
 
 Partial Public Class fmMatOrder
@@ -313,15 +312,15 @@ L1:
         On Error GoTo L1
         Dim lBtn As Button
         Dim lsText As String
-        Dim lsTypeNo As String
+        Dim lsMatNo As String
 
         Timer1.Enabled = False
         If miTypeNo >= 0 Then
             lBtn = TryCast(sender, Button)
             lsText = lBtn.Text
-            lsTypeNo = CStr(lBtn.Tag)
+            lsMatNo = CStr(lBtn.Tag)
             ' Tag holds MatNo and Text holds MatName. Both are needed to find the MatList row.
-            AddFgTmp(lsTypeNo, lsText)
+            AddFgTmp(lsMatNo, lsText)
             CalcTotal()
         End If
 L0:
@@ -516,16 +515,16 @@ L1:
         FGSetHeader(fgTmp, _T("序|編號|物料名稱|單位|數量|備註|說明|單價|類別|RNo"))
         With fgTmp
             .FontSize = 12
-            .ColWidth(0) = 24
-            .ColWidth(2) = 160
-            .ColWidth(1) = 60
-            .ColWidth(4) = 45
-            .ColWidth(3) = 40
-            .ColWidth(5) = 60
-            .ColWidth(6) = 60
-            .ColHidden(7) = True
-            .ColHidden(8) = True
-            .ColHidden(9) = True
+            .ColWidth(FGTMP_ListNo) = 24
+            .ColWidth(FGTMP_MatName) = 160
+            .ColWidth(FGTMP_MatNo) = 60
+            .ColWidth(FGTMP_Qty) = 45
+            .ColWidth(FGTMP_MatUnit) = 40
+            .ColWidth(FGTMP_Remark) = 60
+            .ColWidth(FGTMP_MatRemark) = 60
+            .ColHidden(FGTMP_MatPrice) = True
+            .ColHidden(FGTMP_MatType) = True
+            .ColHidden(FGTMP_RNo) = True
         End With
         ClearWorkData()
         If Not goFC.GetParamValue("ShiftMatRpt", mvShiftMatRpt) Then
@@ -601,20 +600,19 @@ L1:
     Private Sub CalcTotal()
         On Error GoTo L1
         Dim i As Integer
-        Dim dblTotal As Decimal, iEach As Decimal
+        Dim dblTotal As Decimal
 
         If fgTmp.Rows <= 1 Then
             lblTotal.Text = ""
             Exit Sub
         End If
         dblTotal = 0
-        iEach = 0
         For i = 1 To fgTmp.Rows - 1
-            fgTmp(i, 0) = i
-            iEach = iEach + ValFS(fgTmp(i, 4))
+            fgTmp(i, FGTMP_ListNo) = i
+            dblTotal = dblTotal + ValFS(fgTmp(i, FGTMP_Qty))
         Next i
-        If iEach > 0 Then
-            lblTotal.Text = _T("總數量") & ":" & CStr(iEach) & " "
+        If dblTotal > 0 Then
+            lblTotal.Text = _T("總數量") & ":" & CStr(dblTotal) & " "
         End If
 L0:
         On Error Resume Next
@@ -761,11 +759,8 @@ L1:
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim msg As String
-        Dim lD, lT, lN As Date
-        msg = Format(Now, "HH:mm:ss")
         ' lblMode doubles as a clock. Double-clicking it opens the error log.
-        lblMode.Text = msg
+        lblMode.Text = Format(Now, "HH:mm:ss")
     End Sub
 
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
@@ -789,7 +784,7 @@ L1:
         initForm()
     End Sub
 
-    Private Sub fmAP403_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub fmMatOrder_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Shows the items of the first category as soon as the form loads.
         mTypeButtonList(0).PerformClick()
     End Sub
@@ -850,10 +845,10 @@ L1:
         uMatOrder.OrderDate = msOrderDate
         uMatOrder.OrderNo = lsOrderNo
         For I = 1 To fgTmp.Rows - 1
-            uMatOrder.MatNO = fgTmp(I, 1)
-            uMatOrder.MatName = fgTmp(I, 2)
-            uMatOrder.Remark = fgTmp(I, 5)
-            uMatOrder.Qty = fgTmp(I, 4)
+            uMatOrder.MatNO = fgTmp(I, FGTMP_MatNo)
+            uMatOrder.MatName = fgTmp(I, FGTMP_MatName)
+            uMatOrder.Remark = fgTmp(I, FGTMP_Remark)
+            uMatOrder.Qty = fgTmp(I, FGTMP_Qty)
             uMatOrder.MatPrice = fgTmp(I, FGTMP_MatPrice)
             If Not uMatOrder.AddNew(goFC) Then
                 lsMsg = _T("MatOrder新增失敗:") & uMatOrder.MatNO & "/" & uMatOrder.MatName
@@ -1181,7 +1176,7 @@ L1:
             Exit Sub
         End If
         liRow = fgTmp.Row
-        lsQty = CStr(fgTmp(liRow, 4))
+        lsQty = CStr(fgTmp(liRow, FGTMP_Qty))
         ldQty = Val(lsQty)
         ldQty = ldQty - 1
         ' When the quantity reaches zero or less, the line is removed rather than kept at zero.
@@ -1189,7 +1184,7 @@ L1:
             fgTmp.RemoveItem(liRow)
             CalcTotal()
         Else
-            fgTmp(liRow, 4) = ldQty
+            fgTmp(liRow, FGTMP_Qty) = ldQty
             CalcTotal()
         End If
 L0:
@@ -1209,10 +1204,10 @@ L1:
             Exit Sub
         End If
         liRow = fgTmp.Row
-        lsQty = CStr(fgTmp(liRow, 4))
+        lsQty = CStr(fgTmp(liRow, FGTMP_Qty))
         liNum = Val(lsQty)
         liNum = liNum + 1
-        fgTmp(liRow, 4) = liNum
+        fgTmp(liRow, FGTMP_Qty) = liNum
         CalcTotal()
 L0:
         On Error Resume Next
@@ -1241,7 +1236,7 @@ L1:
             fgTmp.RemoveItem(liRow)
             CalcTotal()
         Else
-            fgTmp(liRow, 4) = liNum
+            fgTmp(liRow, FGTMP_Qty) = liNum
             CalcTotal()
         End If
 L0:
@@ -1263,7 +1258,7 @@ L1:
         If frmANumKey.ShowInput2(lsRemark, _T("請輸入備註")) = False Then
             GoTo L0
         End If
-        fgTmp(fgTmp.Row, 5) = lsRemark
+        fgTmp(fgTmp.Row, FGTMP_Remark) = lsRemark
 
 L0:
         On Error Resume Next
@@ -1324,16 +1319,16 @@ L1:
         If lrsTemp.EOF Then
         Else
             Dim lsItemName As Object, lsItemType As Object, lsItemRemark As Object
-            Dim lnItemAmt As Object, lnToru As Object, lnItemQty As Object, lnRow As Object
+            Dim lnItemPrice As Object, lnTypeNo As Object, lnItemQty As Object, lnRow As Object
             Dim lsRemark As Object, lsRemark2 As Object
 
             Do While Not lrsTemp.EOF
-                lnToru = ValFS("" & lrsTemp("TypeNo"))
+                lnTypeNo = ValFS("" & lrsTemp("TypeNo"))
                 lnRow = fgTmp.Rows
                 lsItemName = "" & lrsTemp("ItemName")
 
                 lsItemType = "" & lrsTemp("ItemType")
-                lnItemAmt = ValFS("" & lrsTemp("Price"))
+                lnItemPrice = ValFS("" & lrsTemp("Price"))
                 lnItemQty = ValFS("" & lrsTemp("Qty"))
                 lsItemRemark = ValFS("" & lrsTemp("Amt"))
                 lsRemark = ""
@@ -1341,14 +1336,14 @@ L1:
                 lnDocNo = "" & lrsTemp("OrderNo")
                 fgTmp.AddItem(lnRow)
                 I = fgTmp.Rows - 1
-                fgTmp(I, 8) = lnToru
+                fgTmp(I, FGTMP_MatType) = lnTypeNo
                 fgTmp(I, FGTMP_MatName) = lsItemName
                 fgTmp(I, FGTMP_MatUnit) = lsItemType
-                fgTmp(I, FGTMP_MatPrice) = lnItemAmt
+                fgTmp(I, FGTMP_MatPrice) = lnItemPrice
                 fgTmp(I, FGTMP_Qty) = lnItemQty
                 fgTmp(I, FGTMP_Remark) = lsItemRemark
                 fgTmp(I, FGTMP_MatNo) = lsRemark
-                fgTmp(I, 6) = lsRemark2
+                fgTmp(I, FGTMP_MatRemark) = lsRemark2
                 fgTmp(I, FGTMP_RNo) = "PO:" & lnDocNo
 
                 lrsTemp.MoveNext()
@@ -1374,7 +1369,7 @@ L1:
             Exit Sub
         End If
         ' Shows the item name and its MatList description in the message bar.
-        lsMsg = fgTmp(fgTmp.Row, 2) & "." & fgTmp(fgTmp.Row, 6)
+        lsMsg = fgTmp(fgTmp.Row, FGTMP_MatName) & "." & fgTmp(fgTmp.Row, FGTMP_MatRemark)
         DisplblMsg(lblMsg, lsMsg)
 
 L0:
@@ -1396,7 +1391,7 @@ L1:
         If frmNumKey.ShowInput(lsPrice, _T("請輸入單價")) = False Then
             Exit Sub
         End If
-        fgTmp(fgTmp.Row, 7) = ValFS(lsPrice)
+        fgTmp(fgTmp.Row, FGTMP_MatPrice) = ValFS(lsPrice)
 
 
 L0:
