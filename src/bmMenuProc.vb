@@ -36,7 +36,6 @@ Module bmMenuProc
         vMsg_Err = ""
         vItemNo = 0
         vLineCnt = 0
-        vStr = ""
         vFldCnt = 0
         vLine = ""
         vStr = "MENUITEM"
@@ -56,8 +55,6 @@ Module bmMenuProc
         '讀取變價檔內容
         vLineCnt_Err = 0    '處理失敗
         vProcItemCnt = 0    '處理品項數  成功的
-        vMsg_Err = ""
-        vChrNoLog = ""
         Do While vPCfileRS.EndOfStream = False
             vLineCnt = vLineCnt + 1
             vChrNoLog = _T("資料行數:") & vLineCnt
@@ -162,7 +159,7 @@ Module bmMenuProc
                             vSQL = vSQL & " WHERE TypeNo = @p0"
                             vSQL = vSQL & "   And ItemNo < 900 "
                             R = goFC.ExecuteParams(vSQL, 0, vMenuItem.TypeNo)
-                            vItemNo = CType(ValFS(R("MaxNo") & "") + 1, Integer)
+                            vItemNo = ValFS(R("MaxNo") & "") + 1
                             vMenuItem.ItemNo = vItemNo
                         End If
                         If vMenuItem.AddNew(goFC) = False Then
@@ -183,7 +180,6 @@ Module bmMenuProc
                         End If
                     End If
                 End If
-How:
                 vProcItemCnt = vProcItemCnt + 1
                 If gvCustApp = "TALNONOR" Then
                     vMsg = _T("變價項目:") & vMenuItem.ItemCode & _T(", 品名:") & vMenuItem.ItemName & _T(", 類別代號:") & vMenuItem.TypeNo
@@ -227,15 +223,15 @@ Err_Handler:
 
         Dim vTCFile As String
 
-        Dim vItemname As String 'Delete
+        Dim vTypeName As String 'Delete
         Dim vTypeno As String   'Delete
         Dim vRemark As String   '銷號
-        Dim vKF As String
+        Dim vItemType As String
 
         Dim vTName As String
 
-        Dim vOldFields As String
-        Dim vNewFields As String
+        Dim vFieldNames As String
+        Dim vParamNames As String
         Dim vFLine As String
         Dim vLineCnt As Integer
 
@@ -256,8 +252,8 @@ Err_Handler:
 
         vTypeRowCount = 0
         vTName = ""
-        vOldFields = ""
-        vNewFields = ""
+        vFieldNames = ""
+        vParamNames = ""
 
         vLineCnt = 0
         Do While vTCfileRS.EndOfStream = False
@@ -297,9 +293,9 @@ Err_Handler:
                         End Select
                     End If
                     If vI = 0 Then
-                        vOldFields = QuotName(V(0))
+                        vFieldNames = QuotName(V(0))
                     Else
-                        vOldFields = vOldFields & "," & QuotName(V(vI))
+                        vFieldNames = vFieldNames & "," & QuotName(V(vI))
                     End If
 NextFld:
                 Next
@@ -321,9 +317,9 @@ NextFld:
 
                 vTypeno = V(vFld_TypeNo)
                 If vFld_TypeName > -1 Then
-                    vItemname = UCase(UnQuot(V(vFld_TypeName)))
+                    vTypeName = UCase(UnQuot(V(vFld_TypeName)))
                 Else
-                    vItemname = ""
+                    vTypeName = ""
                 End If
 
                 vSQL = "Delete from menutype where typeno = @p0"
@@ -333,7 +329,7 @@ NextFld:
                 vSQL = "Delete from menuitem where typeno = @p0"
                 goFC.ExecuteParams(vSQL, 0, SQLValue(vTypeno))  '關聯項目檔
 
-                If vItemname = "*DELETE*" Then
+                If vTypeName = "*DELETE*" Then
                     GoTo NextLine
                 End If
             End If
@@ -359,17 +355,17 @@ NextFld:
                 vValues(vI) = SQLValue(V(vI))
 
                 If vI = 0 Then
-                    vNewFields = "@p0"
+                    vParamNames = "@p0"
                 Else
-                    vNewFields = vNewFields & ",@p" & vI
+                    vParamNames = vParamNames & ",@p" & vI
                 End If
 NextVI:
             Next
 
-            vKF = ""
-            If vFld_ItemType > -1 Then vKF = UnQuot(V(vFld_ItemType))
+            vItemType = ""
+            If vFld_ItemType > -1 Then vItemType = UnQuot(V(vFld_ItemType))
 
-            If vKF = "S1" Or vKF = "SN" Then
+            If vItemType = "S1" Or vItemType = "SN" Then
                 vRemark = vValues(vFld_ItemName)
 
                 vSQL = "Delete from menuitem where typeno > 10000 "
@@ -380,8 +376,8 @@ NextVI:
             End If
 
             vSQL = "INSERT INTO " & QuotName(vTName)
-            vSQL = vSQL & " ( " & vOldFields & " ) "
-            vSQL = vSQL & " Values ( " & vNewFields & " ) "
+            vSQL = vSQL & " ( " & vFieldNames & " ) "
+            vSQL = vSQL & " Values ( " & vParamNames & " ) "
 
             goFC.ExecuteParams(vSQL, 0, vValues)
 
